@@ -31,6 +31,7 @@ Public Class MDIForm
         VisitId = 1
         LanguageId = 1
         UserName = "demo_user"
+        PatientName = gnCurrentPatientName
 
         ' If any value is missing, the method returns before the connection is opened and before
         ' the status bar and clock are filled.

@@ -170,7 +170,7 @@ Public Class showReport
 
 End Class
 
-Public Class SQLClient
+Public Class SQLClientHelper
 
     ''' <summary>
     ''' Each call replaces gDBConnection1 with a new connection. Errors are only logged, so
@@ -178,7 +178,7 @@ Public Class SQLClient
     ''' </summary>
     Public Sub getConnected()
 
-        Dim ConnectionString As String
+        Dim ConnectionString As String = System.Configuration.ConfigurationManager.ConnectionStrings("ReportEngine")?.ConnectionString
 
         Try
             If ConnectionString = "" Then

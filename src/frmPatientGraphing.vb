@@ -268,4 +268,60 @@ Partial Public Class frmPatientGraphing
         RaiseEvent PrintGraph(C1Chart2.GetImage(System.Drawing.Imaging.ImageFormat.Gif))
     End Sub
 
+    Private Function GetVisitPoints(ByVal column As String, ByVal VisitCount As Integer) As PointF()
+        Dim ptIn As PointF
+        ' There is one slot per visit in the range. Each row goes into the next slot, so a
+        ' query must not return more rows than VisitCount.
+        Dim pts() As PointF = Array.CreateInstance(GetType(System.Drawing.PointF), VisitCount)
+        Dim index As Integer
+        Dim str As String
+        Dim rs As SqlDataReader
+        Dim SQL As String
+
+        ' Only these two are read as columns of soap. Every other option, headache included,
+        ' is a row of phys_exam_additional_details matched on column_name.
+        If (column.ToLower.Trim = "overall_pain") Or (column = "overall_health") Then
+            str = "select visit_date, " & column
+            str &= " from visits a, soap b"
+            str &= " where patient_id = " & gnCurrentPatientId.ToString
+            str &= " and case_id = " & cmbCase.SelectedValue.ToString
+            str &= " and visit_date between '" & cmbFromDt.Text.Trim & "' and '" & cmbToDt.Text.Trim & "'"
+            ' *= is the SQL Server outer join, so visits with no matching row still return a
+            ' row with a NULL value.
+            str &= " and a.visit_id *= b.visit_id "
+            str &= " order by visit_date"
+        Else
+            str = "select visit_date, pain_level "
+            str &= " from visits a, phys_exam_additional_details b"
+            str &= " where patient_id = " & gnCurrentPatientId.ToString
+            str &= " and case_id = " & cmbCase.SelectedValue.ToString
+            str &= " and visit_date between '" & cmbFromDt.Text.Trim & "' and '" & cmbToDt.Text.Trim & "'"
+            str &= " and a.visit_id *= b.visit_id "
+            str &= " and b.column_name = '" & column & "'"
+            str &= " order by visit_date"
+        End If
+
+        rs = dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, str)
+
+        ' Example: levels 3, NULL, 5 give (1,3), (2,hole), (3,5), and the middle point is not
+        ' drawn.
+        While rs.Read
+            If Not rs.IsDBNull(1) Then
+                If rs.GetValue(1).ToString <> "" Then
+                    ' The stored value must convert to Single.
+                    pts(index) = New System.Drawing.PointF(index + 1, CType(rs.GetValue(1), Single))
+                Else
+                    pts(index) = New System.Drawing.PointF(index + 1, hole_value)
+                End If
+            Else
+                pts(index) = New System.Drawing.PointF(index + 1, hole_value)
+            End If
+            index += 1
+        End While
+        rs.Close()
+
+        Return pts
+
+    End Function
+
 End Class

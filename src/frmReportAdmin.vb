@@ -179,8 +179,7 @@ Public Class frmReportAdmin
         End If
 
         ' Numeric codes are joined into the text and must stay in the same order as the column
-        ' list. Closing text goes in as a quoted literal after FixQuotesForSql; the other text
-        ' values go in as parameters. date_modified is computed in the statement from gTimeOffset.
+        ' list. The text values go in as parameters. date_modified is computed in the statement from gTimeOffset.
         Dim sqlString As String = "INSERT INTO report_admin(logo_loc_align, logo_file, location_align, " & _
             "print_phone_align, print_fax_align, print_doct_name, print_address, print_patient_address, " & _
             "print_patient_file_no, report_heading_align, report_heading_bold, report_heading_italic, " & _
@@ -193,12 +192,13 @@ Public Class frmReportAdmin
             reportHeadAlign & "," & reportHeadPrntBold & "," & reportHeadPrntItly & "," & _
             reportHeadPrntUnderl & "," & sectionHeadAlign & "," & sectionHeadPrntBold & "," & sectionHeadPrntItly & "," & _
             sectionHeadPrntUnderl & "," & subSectionHeadAlign & "," & subSectionHeadPrntBold & "," & subSectionHeadPrntItly & "," & _
-            subSectionHeadPrntUnderl & ",'" & swglobals.FixQuotesForSql(Me.txtCloseing.Text.Trim) & "'," & datAlign & "," & pageNoAlign & ",@footerText," & footerTextAligngn & _
+            subSectionHeadPrntUnderl & ",@closingText," & datAlign & "," & pageNoAlign & ",@footerText," & footerTextAligngn & _
             ",@openWith, @modifiedBy,dbo.offsetdate(" & gTimeOffset.ToString & ")," & printFooterName & ")"
 
         Try
             sqlCommand1 = New SqlCommand(sqlString, gDBConnection1)
             sqlCommand1.Parameters.AddWithValue("@logoFile", Me.txtLFile.Text.Trim)
+            sqlCommand1.Parameters.AddWithValue("@closingText", Me.txtCloseing.Text.Trim)
             sqlCommand1.Parameters.AddWithValue("@footerText", Me.txtFooter.Text.Trim)
             sqlCommand1.Parameters.AddWithValue("@openWith", Me.cmbOpenWith.Text.Trim)
             ' Substitutes an empty string when UserName is Nothing, so the parameter always has a
@@ -358,6 +358,9 @@ Public Class frmReportAdmin
                 Exit Sub
             ElseIf Me.txtFooter.Text.Trim = "" Then
                 MessageBox(Handle, "Enter the footer text ..!!", Me.Text, vbOKOnly + vbInformation)
+                Exit Sub
+            ElseIf Me.txtCloseing.Text.Trim = "" Then
+                MessageBox(Handle, "Enter the closeing text ..!!", Me.Text, vbOKOnly + vbInformation)
                 Exit Sub
             End If
         End If

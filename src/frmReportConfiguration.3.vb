@@ -14,7 +14,7 @@ Partial Public Class frmReportConfiguration
     Friend WithEvents cmbExternalType As swComboBox
 
 #Region "Generated Reports"
-    Private Sub pbView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub pbView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbView.Click
         Dim PatId As Integer
         ' Only the patient summary origin passes the current patient. Any other origin opens the
         ' list with PatId 0.
@@ -30,7 +30,7 @@ Partial Public Class frmReportConfiguration
 #End Region
 
 #Region "Report Explorer"
-    Private Sub btnExplorer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnExplorer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExplorer.Click
         Dim objItem As ListViewItem
         ' When several items are selected the last one wins. SubItems(1) holds the id and
         ' SubItems(4) the name. The id text converts to Integer implicitly, so a non-numeric value
@@ -396,7 +396,7 @@ Partial Public Class frmReportConfiguration
     End Sub
 
 
-    Private Sub lvReportsDisplay_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lvReportsDisplay_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvReportsDisplay.SelectedIndexChanged
         ' With nothing selected Id stays 0, which falls in the non-billing branch.
         Dim Id As Integer = 0
         Dim objItem As ListViewItem

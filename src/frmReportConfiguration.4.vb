@@ -429,7 +429,7 @@ Partial Public Class frmReportConfiguration
         _visitId = LastVisitId
 
     End Sub
-    Private Sub rbRange_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rbRange_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbRange.CheckedChanged
         If rbRange.Checked Then
             dtpFromDate.Enabled = True
             dtpToDate.Enabled = True

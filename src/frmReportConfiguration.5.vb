@@ -102,7 +102,7 @@ Partial Public Class frmReportConfiguration
         FormatDailyLivingSection = strParagraph
     End Function
 
-    Private Sub cmbCase_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbCase_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbCase.SelectedIndexChanged
         loadCombo()
 
         ' _CaseProviderId and CaseType are indexed by SelectedIndex, so they must stay parallel to
@@ -114,7 +114,7 @@ Partial Public Class frmReportConfiguration
         End If
     End Sub
 
-    Private Sub pbCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub pbCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbCopy.Click
 
     End Sub
 
@@ -440,7 +440,7 @@ Partial Public Class frmReportConfiguration
 
     End Sub
 
-    Private Sub cbIncludeInactive_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbIncludeInactive_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbIncludeInactive.CheckedChanged
         loadCaseCombo()
     End Sub
 
@@ -603,7 +603,7 @@ Partial Public Class frmReportConfiguration
         End If
     End Sub
 
-    Private Sub cbIncludeVersion1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbIncludeVersion1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbIncludeVersion1.CheckedChanged
         loadValues()
     End Sub
 

@@ -165,12 +165,6 @@ Partial Public Class frmReportConfiguration
 #End Region
 
 #Region " Structures "
-	Private Structure structReportTitle
-		Dim RptId As Integer
-		Dim Title As String
-		Dim ReportFile As String
-	End Structure
-
 	Private Structure structSignatures
 		Dim ProviderId As Integer
 		Dim ProviderSignature As String
@@ -182,7 +176,6 @@ Partial Public Class frmReportConfiguration
 
 #Region " Windows Form Designer generated code "
 
-	Private WithEvents rbOtherVisit As Melralin.Solutions.swWindowControls.swRadioButton
 #End Region
 
 End Class

@@ -1,6 +1,12 @@
 Partial Class frmReportConfiguration
     Inherits Melralin.Solutions.swfrmStandard.swfrmStandard
 
+    Friend WithEvents lblTimeFrame, lblCase, lblExternalType, lblProvider, lblOffice, lblCaseType, lblToDate, lblFromDate As Melralin.Solutions.swWindowControls.swLabel
+    Friend WithEvents ReportsId, ColumnHeader1, ColumnHeader2, ReportTtile, ReportPath As System.Windows.Forms.ColumnHeader
+    Friend WithEvents OpenWordApp As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents pbConfigure1, pbView, btnExplorer, pbCopy As Melralin.Solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents gbPatientReporting As Melralin.Solutions.swWindowControls.swGroupBox
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.

@@ -23,6 +23,20 @@ Partial Public Class frmReportConfiguration
 
 #End Region
 
+    ''' <summary>
+    ''' Origin 1 runs reports for the current patient; origin 2 runs them by office.
+    ''' </summary>
+    Public Sub New(ByVal Origin As Integer)
+        MyBase.New()
+        InitializeComponent()
+        _Origin = Origin
+        _hashTable = New Hashtable
+        _VisitDateTable = New ArrayList : _VisitIdTable = New ArrayList : _NoteTypeTable = New ArrayList
+        _CaseId = New ArrayList : _CaseProviderId = New ArrayList : _PrintReferredBy = New ArrayList
+        _ClaimNo = New ArrayList : _InsuranceName = New ArrayList : CaseType = New ArrayList
+        _ProviderSignatures = New ArrayList : _ReportTitles = New ArrayList
+    End Sub
+
 #Region " Class Level Variables "
     Private _Origin As Integer
     Private mainClass As main_class
@@ -65,7 +79,7 @@ Partial Public Class frmReportConfiguration
 #Region " Click Functions "
 
 
-    Private Sub radioOtherVisit_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub radioOtherVisit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbOtherVisit.Click
         With cmbDates
             ' With no visits or notes there is nothing to pick, so focus goes back to the
             ' last-visit option. Style 64 is the information icon.
@@ -83,7 +97,7 @@ Partial Public Class frmReportConfiguration
     End Sub
 
 
-    Private Sub radioLastVisit_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub radioLastVisit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbLastVisit.Click
 
         ' Choosing a date in cmbDates overwrites _visitId and _noteType. This restores the
         ' newest entry captured by loadCombo.
@@ -96,7 +110,7 @@ Partial Public Class frmReportConfiguration
         End With
     End Sub
 
-    Private Sub btnConfigure1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnConfigure1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbConfigure1.Click
 
         Dim i As ListViewItem
         ' With several reports selected, the last one in the loop is used.
@@ -198,7 +212,7 @@ Partial Public Class frmReportConfiguration
 
     End Sub
 
-    Private Sub frmReportConfiguration_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmReportConfiguration_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim strCmd As String
         Dim oCmd As SqlCommand
@@ -445,7 +459,7 @@ Partial Public Class frmReportConfiguration
         drCombo.Close()
     End Sub
 
-    Private Sub cmbDates_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbDates_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbDates.SelectedIndexChanged
         If cmbDates.SelectedIndex >= 0 Then
             _visitId = _VisitIdTable.Item(cmbDates.SelectedIndex)
             _noteType = _NoteTypeTable.Item(cmbDates.SelectedIndex)
@@ -484,7 +498,7 @@ Partial Public Class frmReportConfiguration
                 "", "patient", "Print Report", "P")
     End Sub
 
-    Private Sub pbGenerate1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub pbGenerate1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbGenerate1.Click
         Me.Run()
     End Sub
 

@@ -16,7 +16,7 @@ Public Class main_class
                 Next i
             End With
         Catch ex As Exception
-            Debug.WriteLine("Exception occured while " + enable * -1 + " contols. !!" + ex.Message)
+            Debug.WriteLine("Exception occured while " & enable * -1 & " contols. !!" & ex.Message)
         End Try
     End Sub
     Public Sub Enable_Disable_TextBox(ByVal formName As Form, ByVal enable As Boolean)
@@ -33,7 +33,7 @@ Public Class main_class
                 Next i
             End With
         Catch ex As Exception
-            Debug.WriteLine("Exception occured while " + enable * -1 + " TextBox control !!" + ex.Message)
+            Debug.WriteLine("Exception occured while " & enable * -1 & " TextBox control !!" & ex.Message)
         End Try
     End Sub
     ''' <summary>

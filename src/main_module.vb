@@ -30,7 +30,21 @@ Module main_module
     Public Const FORMAT_MESSAGE_FROM_SYSTEM = &H1000
 
 #Region "Open Exe from Browser Page"
-    Declare Function MessageBox Lib "user32" Alias "MessageBoxA" (ByVal hwnd As IntPtr, ByVal lpText As String, ByVal lpCaption As String, ByVal wType As Long) As Long
+    ''' <summary>
+    ''' Win32-style MessageBox(hwnd, text, caption, type) shown through WinForms: the low nibble of
+    ''' wType picks the buttons, the next one the icon, and the answer comes back as IDOK (1),
+    ''' IDCANCEL (2), IDABORT (3), IDRETRY (4), IDIGNORE (5), IDYES (6) or IDNO (7).
+    ''' </summary>
+    Function MessageBox(ByVal hwnd As IntPtr, ByVal lpText As String, ByVal lpCaption As String, ByVal wType As Long) As Long
+        Return System.Windows.Forms.MessageBox.Show(lpText, lpCaption, CType(wType And &HF, MessageBoxButtons), CType(wType And &HF0, MessageBoxIcon))
+    End Function
+    ''' <summary>
+    ''' Lets MessageBox.Show(...) reach System.Windows.Forms.MessageBox although the module's
+    ''' MessageBox function shares its name.
+    ''' </summary>
+    Function MessageBox() As System.Windows.Forms.MessageBox
+        Return Nothing
+    End Function
     Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As IntPtr, ByVal ipOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal cShowCmd As Long) As Long
     Declare Function GetLastError Lib "Kernel32" Alias "GetLastError" () As Long
 
@@ -92,7 +106,7 @@ Module main_module
     ''' </summary>
     Sub getConnection()
         Try
-            Dim SqlClnt As New SQLClient
+            Dim SqlClnt As New SQLClientHelper
             SqlClnt.getConnected()
             SqlClnt = Nothing
         Catch ex As Exception
@@ -101,7 +115,7 @@ Module main_module
     End Sub
     Sub get2Connection()
         Try
-            Dim SqlClnt As New SQLClient
+            Dim SqlClnt As New SQLClientHelper
             SqlClnt.get2Connected()
             SqlClnt = Nothing
         Catch ex As Exception
