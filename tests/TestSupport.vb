@@ -62,8 +62,12 @@ Public Module TestSupport
     End Function
 
     ''' <summary>Clicks a button, or raises Click on any control, as a user's click does.</summary>
-    Public Sub Click(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+    Public Sub Click(ByVal c As Object)
+        If TypeOf c Is MenuItem Then
+            CType(c, MenuItem).PerformClick()
+        Else
+            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+        End If
         Application.DoEvents()
     End Sub
 
