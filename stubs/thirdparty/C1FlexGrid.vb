@@ -1,7 +1,8 @@
 ' Stand-in for ComponentOne's flex grid (C1.Win.C1FlexGrid.C1FlexGrid), with only the members the mass
 ' text editor uses. It hosts an editable DataGridView. As in the original, row 0 is the fixed header row:
 ' Item(0, c) is column c's caption and data row r is the DataGridView's row r - 1. ColumnInfo sets the
-' columns (count, Width, Caption, Visible, DataType); the Styles string is kept but not applied.
+' columns (count, Width, Caption, Visible, DataType). Cells draw wrapped multi-line text (the grid does
+' this itself, as Mono's DataGridView does not); the Styles string is kept but not applied.
 Namespace C1.Win.C1FlexGrid
 
     Public Enum AllowSortingEnum
@@ -94,6 +95,7 @@ Namespace C1.Win.C1FlexGrid
         Private _columnInfo As String = ""
         Private _extendLastCol As Boolean
         Private _allowSorting As AllowSortingEnum = AllowSortingEnum.SingleColumn
+        Private _fitting As Boolean
 
         Public ReadOnly Property Rows As RowCollection
         Public Property Styles As CellStyleCollection
@@ -178,11 +180,22 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         Private Sub ApplyColumnModes()
-            Dim last As DataGridViewColumn = _grid.Columns.GetLastColumn(DataGridViewElementStates.Visible, DataGridViewElementStates.None)
             For Each col As DataGridViewColumn In _grid.Columns
                 col.SortMode = If(_allowSorting = AllowSortingEnum.None, DataGridViewColumnSortMode.NotSortable, DataGridViewColumnSortMode.Automatic)
-                col.AutoSizeMode = If(_extendLastCol AndAlso col Is last, DataGridViewAutoSizeColumnMode.Fill, DataGridViewAutoSizeColumnMode.None)
             Next
+            FitLastColumn()
+        End Sub
+
+        ''' <summary>With ExtendLastCol, the last visible column takes the width the others leave.</summary>
+        Private Sub FitLastColumn() Handles _grid.Resize, _grid.ColumnWidthChanged
+            If Not _extendLastCol OrElse _fitting Then Return
+            Dim last As DataGridViewColumn = _grid.Columns.Cast(Of DataGridViewColumn)().LastOrDefault(Function(c) c.Visible)
+            If last Is Nothing Then Return
+            Dim used As Integer = _grid.Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible AndAlso c IsNot last).Sum(Function(c) c.Width)
+            Dim vbar As Boolean = _grid.Controls.OfType(Of VScrollBar)().Any(Function(b) b.Visible)
+            _fitting = True
+            last.Width = Math.Max(last.MinimumWidth, _grid.ClientSize.Width - used - 2 - If(vbar, SystemInformation.VerticalScrollBarWidth, 0))
+            _fitting = False
         End Sub
 
         ''' <summary>Cell value; row 0 is the header row, whose cells are the column captions.</summary>
@@ -228,9 +241,35 @@ Namespace C1.Win.C1FlexGrid
             Return _grid.BeginEdit(False)
         End Function
 
-        ''' <summary>Makes the row tall enough for the wrapped text of all its cells.</summary>
+        ''' <summary>Makes the row tall enough for the wrapped text of all its visible cells.</summary>
         Public Sub AutoSizeRow(ByVal row As Integer)
-            If row >= 1 AndAlso row <= _grid.Rows.Count Then _grid.AutoResizeRow(row - 1, DataGridViewAutoSizeRowMode.AllCells)
+            If row < 1 OrElse row > _grid.Rows.Count Then Return
+            Dim h As Integer = _grid.RowTemplate.Height
+            For Each col As DataGridViewColumn In _grid.Columns
+                If col.Visible Then
+                    Dim text As String = Convert.ToString(_grid.Rows(row - 1).Cells(col.Index).Value)
+                    h = Math.Max(h, TextRenderer.MeasureText(text, CellFont, New Size(Math.Max(1, col.Width - 4), 0), TextFlags).Height + 6)
+                End If
+            Next
+            _grid.Rows(row - 1).Height = h
+        End Sub
+
+        Private Const TextFlags As TextFormatFlags = TextFormatFlags.WordBreak Or TextFormatFlags.ExpandTabs Or TextFormatFlags.NoPrefix
+
+        Private ReadOnly Property CellFont As Font
+            Get
+                Return If(_grid.DefaultCellStyle.Font, _grid.Font)
+            End Get
+        End Property
+
+        ''' <summary>Data cells draw their text wrapped, line breaks and tabs included, from the top left.</summary>
+        Private Sub Grid_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs) Handles _grid.CellPainting
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+            e.Paint(e.CellBounds, DataGridViewPaintParts.All And Not DataGridViewPaintParts.ContentForeground)
+            Dim selected As Boolean = (e.State And DataGridViewElementStates.Selected) <> 0
+            TextRenderer.DrawText(e.Graphics, Convert.ToString(e.Value), If(e.CellStyle.Font, CellFont), Rectangle.Inflate(e.CellBounds, -2, -3),
+                                  If(selected, e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor), TextFlags)
+            e.Handled = True
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
