@@ -22,18 +22,18 @@ INSERT INTO report_master (rpt_id, rpt_code, rpt_name, screen_name, rpt_file, rp
  (32, 'XRAY', 'X-Ray Report', 'X-Ray Report', 'VisitReport.rtf', NULL, 'Y', 14),
  (40, 'LETTER', 'Letter', 'Letters', 'Letter.rtf', NULL, 'Y', 15),
  (75, 'GRAPH', 'Patient Progress Graph', 'Patient Graphing', 'VisitReport.rtf', NULL, 'Y', 16),
- (100, 'REFER', 'Referral Thank You', 'Referral Letters', 'Letter.rtf', NULL, 'Y', 20),
- (110, 'WELCOME', 'Welcome Letter', 'Welcome Letters', 'Letter.rtf', NULL, 'Y', 21),
+ (100, 'REFER', 'Referral Thank You', 'Referral Letters', 'Referral.rtf', NULL, 'Y', 20),
+ (110, 'WELCOME', 'Welcome Letter', 'Welcome Letters', 'Welcome.rtf', NULL, 'Y', 21),
  (120, 'DL', 'Daily Living', 'Daily Living', 'DailyLiving.rtf', NULL, 'Y', 22),
- (121, 'DLCP', 'Chronic Pain', 'Daily Living - Chronic Pain', 'DailyLiving.rtf', NULL, 'Y', 23),
- (122, 'DLLB', 'Low Back Pain', 'Daily Living - Low Back Pain', 'DailyLiving.rtf', NULL, 'Y', 24),
- (123, 'DLNP', 'Neck Pain', 'Daily Living - Neck Pain', 'DailyLiving.rtf', NULL, 'Y', 25),
- (124, 'DLHA', 'Headache', 'Daily Living - Headache', 'DailyLiving.rtf', NULL, 'Y', 26),
- (165, 'MARKET', 'Marketing Letter', 'Marketing Letters', 'Letter.rtf', NULL, 'Y', 27),
- (200, 'INTENT', 'Letter of Intent', 'Letter of Intent', 'Letter.rtf', NULL, 'Y', 28),
+ (121, 'DLCP', 'Chronic Pain', 'Daily Living - Chronic Pain', 'OfficeReport.rtf', NULL, 'Y', 23),
+ (122, 'DLLB', 'Low Back Pain', 'Daily Living - Low Back Pain', 'OfficeReport.rtf', NULL, 'Y', 24),
+ (123, 'DLNP', 'Neck Pain', 'Daily Living - Neck Pain', 'OfficeReport.rtf', NULL, 'Y', 25),
+ (124, 'DLHA', 'Headache', 'Daily Living - Headache', 'OfficeReport.rtf', NULL, 'Y', 26),
+ (165, 'MARKET', 'Marketing Letter', 'Marketing Letters', 'Welcome.rtf', NULL, 'Y', 27),
+ (200, 'INTENT', 'Letter of Intent', 'Letter of Intent', 'LetterOfIntent.rtf', NULL, 'Y', 28),
  (5000, 'EXTRPT', 'Practice Summary', 'Practice Summary (external file)', 'External.rtf', NULL, 'Y', 30),
- (10000, 'ACRADD', 'ACR Addendum Operative Report', 'ACR Addendum Operative Report', NULL, NULL, 'Y', 31),
- (10001, 'PSTAT', 'Patient Status Report', 'Patient Status Report', NULL, NULL, 'Y', 32);
+ (10000, 'ACRADD', 'ACR Addendum Operative Report', 'ACR Addendum Operative Report', '', NULL, 'Y', 31),
+ (10001, 'PSTAT', 'Patient Status Report', 'Patient Status Report', '', NULL, 'Y', 32);
 
 -- Report 14 has a custom title, so running it opens the title picker.
 INSERT INTO report_titles (rpt_titles_id, rpt_id, rpt_title, rpt_file, status) VALUES
@@ -134,3 +134,9 @@ INSERT INTO daily_living_text VALUES (1, 1, 'Sitting', 'I can sit as long as I l
  'I can sit for half an hour', 'I cannot sit at all', NULL, NULL);
 INSERT INTO workflow_items VALUES (1, 1, 1);
 INSERT INTO wf_categories_items VALUES (2, 1, 1);
+
+-- Combo lists (swComboBox.ZComboBoxId): 1 titles and 2 states (Letters), 6 offices (office reports 120-124).
+INSERT INTO combo_values (combo_id, value_text, display_text, sequence_no) VALUES
+ (1, 'Dr.', 'Dr.', 1), (1, 'Mr.', 'Mr.', 2), (1, 'Mrs.', 'Mrs.', 3), (1, 'Ms.', 'Ms.', 4),
+ (2, 'IL', 'Illinois', 1), (2, 'IN', 'Indiana', 2), (2, 'WI', 'Wisconsin', 3),
+ (6, '1', 'Sample Clinic', 1);

@@ -48,7 +48,7 @@ CREATE TABLE visit_output (visit_id int NOT NULL PRIMARY KEY, patient_id int NUL
   objective_text text NULL, assessment_text text NULL, plan_text text NULL, today_treatment_text text NULL,
   row_version int NULL, create_dt datetime NULL, update_dt datetime NULL);
 CREATE TABLE system_settings (print_signature varchar(20) NULL, print_insurance_co_name char(1) NULL,
-  print_patient_signature char(1) NULL, print_post_procedure_signature char(1) NULL, print_signatures_horz char(1) NULL,
+  print_patient_signature varchar(20) NULL, print_post_procedure_signature varchar(20) NULL, print_signatures_horz char(1) NULL,
   post_signature_title varchar(50) NULL, kiosk_signature_title varchar(50) NULL, print_all_new_page char(1) NULL,
   print_using_custom_template char(1) NULL, enable_custom_report_titles char(1) NULL,
   print_treatment_purpose char(1) NULL, print_treatment_diagnosis char(1) NULL, print_sublux_on_exam char(1) NULL,
@@ -221,6 +221,9 @@ CREATE TABLE daily_living_text (screen_id int NOT NULL, language_id int NOT NULL
   statement_4 varchar(255) NULL, statement_5 varchar(255) NULL, statement_6 varchar(255) NULL);
 CREATE TABLE workflow_items (wf_item_id int NOT NULL, screen_id int NOT NULL, language_id int NOT NULL);
 CREATE TABLE wf_categories_items (wf_category_id int NOT NULL, wf_item_id int NOT NULL, sequence_no int NULL);
+-- Not named in src/: proposed for the swComboBox stand-in's LoadComboBox (the lists its ZComboBoxId names).
+CREATE TABLE combo_values (combo_id int NOT NULL, value_text varchar(100) NULL, display_text varchar(100) NULL,
+  sequence_no int NULL);
 
 -- The current time moved by the offset (hours) the callers pass as gTimeOffset.
 CREATE FUNCTION dbo.offsetdate(@offset float) RETURNS datetime AS BEGIN RETURN DATEADD(hour, @offset, GETDATE()) END;

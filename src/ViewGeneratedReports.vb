@@ -262,8 +262,13 @@ Public Class ViewGeneratedReports
                 drCurrent.Close()
 
             End If
-            ' Unsent rows are opened straight from disk.
-            objProgram.OpenGeneratedReport(lviDelete.SubItems(0).Text)
+            ' Unsent rows are opened straight from disk. A machine with no program for .rtf
+            ' files keeps the written file and goes on to the next row.
+            Try
+                objProgram.OpenGeneratedReport(lviDelete.SubItems(0).Text)
+            Catch ex As Exception
+                Debug.WriteLine("Open report exception " & ex.Message)
+            End Try
 
         Next
 
@@ -311,7 +316,7 @@ Public Class ViewGeneratedReports
                     sFileDate = Me.lvExistingReports.Items(Me.lvExistingReports.SelectedIndices(0)).SubItems(1).Text
                     ' If the file is gone, nothing is stored and no message is shown.
                     If File.Exists(sFileToMark) Then
-                        Dim vFile As New StreamReader(sFileToMark, System.Text.Encoding.ASCII, False)
+                        Dim vFile As New StreamReader(sFileToMark, System.Text.Encoding.Default, False)
 
 
                         sFileContents = vFile.ReadToEnd()

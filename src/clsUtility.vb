@@ -152,14 +152,14 @@ Public Class ReportOptions
     End Sub
 
     ''' <summary>
-    ''' Align values 2 and 3 both produce \qc. Any other value, including the 0 that a null
+    ''' Align 2 produces \qc and 3 produces \qr. Any other value, including the 0 that a null
     ''' column gives, produces a plain left "\pard".
     ''' </summary>
     Public Sub RtfJustify(ByRef sText As String, ByVal Align As Integer)
         If Align = 2 Then
             sText = "\pard\qc " & sText
         ElseIf Align = 3 Then
-            sText = "\pard\qc " & sText
+            sText = "\pard\qr " & sText
         Else
             sText = "\pard " & sText
         End If

@@ -46,8 +46,9 @@ Public Class frmEditMassText
         reader1 = i1.ExecuteReader
 
         ' gDBConnection1 still has reader1 open, so the sub-section query for each label runs on a
-        ' second connection. That connection is closed again once loading ends.
-        gDBConnection2.Open()
+        ' second connection, opened unless the Run screen left it open. It is closed again once
+        ' loading ends.
+        get2Connection()
 
         While reader1.Read
 

@@ -388,8 +388,8 @@ Format(CDate(dtpFromDate.Text), "yyyy_MM_dd") & "_TO_" & Format(CDate(dtpToDate.
 
                     rptTemplate = rptTemplate.Replace("[%ClaimNo%]", rptHeaderInfo.InsuranceClaimNo)
                     ' _InsuranceName is indexed by the combo position, so it must stay in the same
-                    ' order as the cmbCase items.
-                    If cmbCase.SelectedIndex <> -1 Then
+                    ' order as the cmbCase items. The blank last entry (all cases) has none.
+                    If cmbCase.SelectedIndex <> -1 And cmbCase.Text <> "" Then
                         rptTemplate = rptTemplate.Replace("[%InsName%]", _InsuranceName(cmbCase.SelectedIndex))
                     End If
 
@@ -657,8 +657,13 @@ Format(CDate(dtpFromDate.Text), "yyyy_MM_dd") & "_TO_" & Format(CDate(dtpToDate.
                 Debug.WriteLine("End Write to disk: " & Now.ToLongTimeString())
                 If _bGlobalExport = False Then
                     mainClass = New main_class
-                    ' The file is opened for the user only when not exporting.
-                    mainClass.OpenGeneratedReport(rptFilename)
+                    ' The file is opened for the user only when not exporting. A machine with no
+                    ' program for .rtf files keeps the written file and still records the run.
+                    Try
+                        mainClass.OpenGeneratedReport(rptFilename)
+                    Catch ex As Exception
+                        Debug.WriteLine("Open report exception " & ex.Message)
+                    End Try
                     mainClass = Nothing
 
                 End If

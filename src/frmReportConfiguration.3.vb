@@ -444,7 +444,9 @@ Partial Public Class frmReportConfiguration
 
         End If
 
-        ' office filter
+        ' office filter: the office reports show the office list (combo 6) in the date row
+        If RptId >= 120 And RptId <= 124 And cmbOffice.Items.Count = 0 Then cmbOffice.LoadComboBox()
         If RptId >= 120 And RptId <= 124 Then cmbOffice.Enabled = True
+        cmbOffice.Visible = (RptId >= 120 And RptId <= 124) : lblOffice.Visible = cmbOffice.Visible
     End Sub
 End Class

@@ -381,15 +381,13 @@ Partial Public Class frmReportConfiguration
         ' Letters always go through signature handling, whatever the print setting.
         If RptType = "Letter" Or swglobals.gPrintSignature = RptType Or swglobals.gPrintSignature = "Both" Then
             If RptType = "Letter" Then
-                ' When no signature print setting is set, a letter loads the provider list only
-                ' long enough to pick the case provider's signature. FindSignature must run before
-                ' the Clear, since the cleared list matches no provider.
+                ' When no signature print setting is set, a letter loads the provider list (once)
+                ' to pick the case provider's signature, and keeps it for the treating provider's
+                ' signature below.
                 If swglobals.gPrintSignature = Nothing Then
-                    LoadSignatures()
+                    If Not _bLoadedSignatures Then LoadSignatures()
                     _bLoadedSignatures = True
                     _CurrentCaseSignature = FindSignature(CType(_CaseProviderId(cmbCase.SelectedIndex), Integer))
-                    _ProviderSignatures.Clear()
-                    _bLoadedSignatures = False
                 End If
             End If
 

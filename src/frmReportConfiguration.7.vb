@@ -54,7 +54,8 @@ Partial Public Class frmReportConfiguration
 		Try
 			All = lvReportsDisplay.SelectedItems
 			' With several reports selected, the last one wins. Columns hold name in 4, id in 1,
-			' code in 2 and file under Reports in 3.
+			' code in 2 and file under Reports in 3. With none selected _rptName stays Nothing.
+			_rptName = Nothing
 			For Each item In All
 				_rptName = item.SubItems(4).Text
 				_rptId = CInt(item.SubItems(1).Text)

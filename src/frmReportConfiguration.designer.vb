@@ -447,7 +447,7 @@ Partial Class frmReportConfiguration
         'dtpToDate
         '
         Me.dtpToDate.Checked = False
-        Me.dtpToDate.Format = System.Windows.Forms.DateTimePickerFormat.Custom
+        Me.dtpToDate.Format = System.Windows.Forms.DateTimePickerFormat.Short
         Me.dtpToDate.Location = New System.Drawing.Point(480, 144)
         Me.dtpToDate.MinDate = New Date(1800, 1, 1, 0, 0, 0, 0)
         Me.dtpToDate.Name = "dtpToDate"

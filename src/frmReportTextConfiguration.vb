@@ -82,6 +82,7 @@ Public Class frmReportTextConfiguration
                         lvItem.Selected = True
                     End If
                 Next
+                ShowText()
             End If
             '' append the label code
             lblLabelId.Text = lblLabelId.Text & " " & _labelId.ToString()
@@ -250,8 +251,8 @@ Public Class frmReportTextConfiguration
 
     ''' <summary>
     ''' Updates the row picked in the list through _custom_id. That value stays 0 until ShowText has
-    ''' run from a click. ValidateTags must run before the command reads txtMessage.Text so the
-    ''' quote replacement is stored.
+    ''' run from a click or for the row pre-selected at load. ValidateTags must run before the
+    ''' command reads txtMessage.Text so the quote replacement is stored.
     ''' </summary>
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         '' if requiremnt is check please ..!!!!!

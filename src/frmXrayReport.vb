@@ -51,8 +51,7 @@ Public Class frmXrayReport
         rdrXrayReports.Close()
 
         If cntRows = 0 Then
-            ' Load runs before the form is shown, so VisibleChanged reports this once the form
-            ' appears.
+            ' Load runs before the form is shown, so Shown reports this once the form appears.
             bNoXraysFound = True
         ElseIf cntRows > 0 Then
             lvVisits.Items(0).Selected = True
@@ -108,9 +107,9 @@ Public Class frmXrayReport
         End If
     End Sub
 
-    Private Sub frmXrayReport_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        ' Closing hides the form and raises VisibleChanged again, so bDidAlready stops the message
-        ' from showing twice.
+    Private Sub frmXrayReport_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        ' Shown, not VisibleChanged: closing an MDI child while it is still being shown fails.
+        ' bDidAlready stops the message from showing twice.
         If Me.bNoXraysFound And Not Me.bDidAlready Then
             Me.bDidAlready = True
             MessageBox.Show("No XRay findings have been entered for this patient's case")

@@ -425,7 +425,7 @@ Partial Public Class generateReport
     Else
       lstrSQL = lstrSQL & "from duress_loss_levels a, duress_loss_items b, phys_exam_loss_enjoyment c "
     End If
-    lstrSQL = lstrSQL & "where a.duress_loss_item_id = b.duress_loss_level_id     "
+    lstrSQL = lstrSQL & "where a.duress_loss_level_id = b.duress_loss_level_id     "
     lstrSQL = lstrSQL & "and b.duress_loss_item_id = c.duress_loss_item_id "
     lstrSQL = lstrSQL & "and c.visit_id = @visit_id"
     lComm = New SqlClient.SqlCommand(lstrSQL, gDBConnection5)

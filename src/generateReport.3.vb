@@ -344,6 +344,12 @@ Partial Public Class generateReport
                 ' Reports 30 and 18 compare against a prior visit, so its values are loaded into
                 ' _hashTablePrior as well.
                 If reportId = 30 Or reportId = 18 Then
+                    ' Without a prior visit from the caller, report 30 takes the patient's first
+                    ' initial visit, or else the current visit.
+                    If reportId = 30 And PriorVisitId = 0 Then
+                        GetPriorVisit(PriorVisitId, patientId)
+                        If PriorVisitId = -1 Then PriorVisitId = visitId
+                    End If
 
                     If loadHashTable(patientId, PriorVisitId, _hashTablePrior) = True Then
                         Debug.WriteLine("Successfully loaded values to hashTable..!!!! ")

@@ -353,17 +353,16 @@ Partial Public Class generateReport
         Dim sb As StringBuilder = New StringBuilder
         Dim rptText As String = ""
 
-        ' The report body is built for swglobals.gnCurrentPatientId, while PatientId is used only
-        ' for the inserted row. The sub-section id goes in as text (3 becomes "3"), and the last
-        ' argument is "0".
-        getReport(RptId, "", swglobals.gnCurrentPatientId, VisitId, rhi, sb, ops, SectId, CType(SubSectId, String), CType(0, String))
+        ' The body is built for the given patient and visit (note type 1), limited to the section
+        ' and sub-section.
+        getReport(RptId, "", PatientId, VisitId, rhi, sb, ops, SectId, SubSectId, 1, "", "")
         rptText = sb.ToString
 
         Dim cmd As SqlClient.SqlCommand
         Dim sSql As String
         ' This batch updates the visit's existing visit_output row or inserts one, and row_version
-        ' is bumped on every update. Only RptId 8 with SectId 1 to 5 adds a column name between
-        ' this text and "@rptText" below.
+        ' is bumped on every update. SectId 1 to 5 add a column name between this text and
+        ' "@rptText" below.
         sSql = "if exists(select 1 from visit_output where visit_id = " & VisitId.ToString & ") begin update visit_output set row_version = row_version + 1, update_dt = dbo.offsetdate(" & swglobals.gTimeOffset.ToString & "), "
 
         If RptId = 8 Then 'Office Visit Report
@@ -373,17 +372,17 @@ Partial Public Class generateReport
             If rptText.LastIndexOf("\par") > 0 Then
                 rptText = rptText.Remove(0, rptText.LastIndexOf("\par") + 4)
             End If
-            If SectId = 1 Then
-                sSql &= " subjective_text = "
-            ElseIf SectId = 2 Then
-                sSql &= " objective_text = "
-            ElseIf SectId = 3 Then
-                sSql &= " assessment_text = "
-            ElseIf SectId = 4 Then
-                sSql &= " plan_text = "
-            ElseIf SectId = 5 Then
-                sSql &= " today_treatment_text = "
-            End If
+        End If
+        If SectId = 1 Then
+            sSql &= " subjective_text = "
+        ElseIf SectId = 2 Then
+            sSql &= " objective_text = "
+        ElseIf SectId = 3 Then
+            sSql &= " assessment_text = "
+        ElseIf SectId = 4 Then
+            sSql &= " plan_text = "
+        ElseIf SectId = 5 Then
+            sSql &= " today_treatment_text = "
         End If
 
         ' The update changes only the one section column and leaves the other sections as they

@@ -270,9 +270,9 @@ Partial Public Class generateReport
                 Return "X" 'To identify as Complaint column....
 
             Else
-                sql = "select x.description " & _
-                      "from patient_complaints a, patient_complaints_detail b, image_option_types b "
-                sql = sql & " where a.visit_id = " & visitId + " and a.complaint_id = b.complaint_id = b.option_type_id = c.option_type_id and c.option_type = @optionType"
+                sql = "select c.description " & _
+                      "from patient_complaints a, patient_complaints_detail b, image_option_types c "
+                sql = sql & " where a.visit_id = " & visitId & " and a.complaint_id = b.complaint_id and b.option_type_id = c.option_type_id and c.option_type = @optionType"
                 sqlParams.Add(New SqlParameter("@optionType", columnName))
             End If
 

@@ -159,6 +159,8 @@ Public Class TdsConnection
             Dim name As String = Encoding.Unicode.GetString(d, p + 1, n * 2).TrimStart("@"c).ToLowerInvariant
             p += 1 + n * 2 + 1
             Dim v As Object = TdsValues.ReadParam(d, p)
+            ' SQL Server reads 'MM/dd/yyyy' text as a date where it meets a date column; stored dates here are text
+            If TypeOf v Is String AndAlso RegularExpressions.Regex.IsMatch(CStr(v), "^\d{1,2}/\d{1,2}/\d{4}$") Then v = CDate(TdsValues.ParseDate(v)).ToString(TdsValues.DateFormat)
             values.Add(v)
             If values.Count > 2 AndAlso name <> "" Then prm(name) = v
         End While
