@@ -262,13 +262,8 @@ Public Class ViewGeneratedReports
                 drCurrent.Close()
 
             End If
-            ' Unsent rows are opened straight from disk. A machine with no program for .rtf
-            ' files keeps the written file and goes on to the next row.
-            Try
-                objProgram.OpenGeneratedReport(lviDelete.SubItems(0).Text)
-            Catch ex As Exception
-                Debug.WriteLine("Open report exception " & ex.Message)
-            End Try
+            ' Unsent rows are opened straight from disk.
+            objProgram.OpenGeneratedReport(lviDelete.SubItems(0).Text)
 
         Next
 

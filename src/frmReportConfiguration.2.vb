@@ -657,13 +657,8 @@ Format(CDate(dtpFromDate.Text), "yyyy_MM_dd") & "_TO_" & Format(CDate(dtpToDate.
                 Debug.WriteLine("End Write to disk: " & Now.ToLongTimeString())
                 If _bGlobalExport = False Then
                     mainClass = New main_class
-                    ' The file is opened for the user only when not exporting. A machine with no
-                    ' program for .rtf files keeps the written file and still records the run.
-                    Try
-                        mainClass.OpenGeneratedReport(rptFilename)
-                    Catch ex As Exception
-                        Debug.WriteLine("Open report exception " & ex.Message)
-                    End Try
+                    ' The file is opened for the user only when not exporting.
+                    mainClass.OpenGeneratedReport(rptFilename)
                     mainClass = Nothing
 
                 End If

@@ -132,8 +132,17 @@ Public Class main_class
     End Function
 #End Region
 
+    ''' <summary>
+    ''' Opens the report with the program the system has for it. Where there is none (Mono opens
+    ''' no .rtf this way) the file stays as written and False comes back.
+    ''' </summary>
     Public Function OpenGeneratedReport(ByVal ReportFile As String) As Boolean
-        Process.Start(ReportFile)
+        Try
+            Process.Start(ReportFile)
+            Return True
+        Catch ex As Exception
+            Debug.WriteLine("Could not open the report " & ReportFile & ": " & ex.Message)
+        End Try
 
     End Function
 
