@@ -221,6 +221,9 @@ CREATE TABLE daily_living_text (screen_id int NOT NULL, language_id int NOT NULL
   statement_4 varchar(255) NULL, statement_5 varchar(255) NULL, statement_6 varchar(255) NULL);
 CREATE TABLE workflow_items (wf_item_id int NOT NULL, screen_id int NOT NULL, language_id int NOT NULL);
 CREATE TABLE wf_categories_items (wf_category_id int NOT NULL, wf_item_id int NOT NULL, sequence_no int NULL);
+-- Not named in src/: read by the swglobals stand-in's GetMedications / GetAllergies.
+CREATE TABLE patient_medications (patient_id int NOT NULL, medication varchar(100) NULL);
+CREATE TABLE patient_allergies (patient_id int NOT NULL, allergy varchar(100) NULL);
 -- Not named in src/: proposed for the swComboBox stand-in's LoadComboBox (the lists its ZComboBoxId names).
 CREATE TABLE combo_values (combo_id int NOT NULL, value_text varchar(100) NULL, display_text varchar(100) NULL,
   sequence_no int NULL);
