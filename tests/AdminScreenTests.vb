@@ -1,4 +1,3 @@
-Imports System.Text
 
 ''' <summary>
 ''' Jobs 11 and 17 to 20 (issue 9): prior reports, report administration, the report opener, the

@@ -1,4 +1,3 @@
-Imports System.Text
 
 ''' <summary>
 ''' The report engine (issue 6): getReport fills a report's sections from the visit's data, and

@@ -1,4 +1,3 @@
-Imports System.Reflection
 
 ''' <summary>
 ''' Jobs 2, 3, 9 and 10 (issue 7): running reports from the Run screen, frmReportConfiguration,

@@ -1,4 +1,3 @@
-Imports System.Reflection
 
 ''' <summary>
 ''' What the tests share: the database of the SQL Server stand-in, the message boxes and modal

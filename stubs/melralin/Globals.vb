@@ -1,6 +1,5 @@
 ' Stand-in for the maker's shared globals library (swglobals): connections, settings and helper
 ' functions the report engine reads. Written from the callers in src/.
-Imports System.Configuration
 
 Namespace Melralin.Solutions.Globals
 

@@ -1,7 +1,4 @@
 ' Stand-in for the maker's RTF helper library: turns an image into an RTF picture group.
-Imports System.Drawing.Imaging
-Imports System.IO
-Imports System.Text
 
 Namespace Melralin.Solutions.Rtf
 

@@ -1,8 +1,6 @@
 ' Stand-in for the maker's standard form library: swfrmStandard (a form with a left button panel and
 ' a Close button) and swfrmStandardSave (loads, edits and saves one row of ZTableName).
 ' Written from the callers in src/.
-Imports Melralin.Solutions.swWindowControls
-Imports Melralin.Solutions.Globals
 
 Namespace Melralin.Solutions.swfrmStandard
 

@@ -1,6 +1,5 @@
 ' Stand-in for the maker's window controls library: WinForms controls carrying the Z* data-binding
 ' settings the screens set in their designers. Written from the callers in src/.
-Imports System.ComponentModel
 
 Namespace Melralin.Solutions.swWindowControls
 

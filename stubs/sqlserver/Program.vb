@@ -1,9 +1,5 @@
 ' Stands in for SQL Server: starts one in-memory SQLite database from db/schema.sql and
 ' db/data.sql and serves it over TDS on 127.0.0.1:<Port>.
-Imports System.Configuration
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Threading
 
 Module Program
     Private ReadOnly Db As New SqliteDb

@@ -1,6 +1,5 @@
 ' Stands in for SQL Server: the storage engine, a thin binding to the system libsqlite3.
 ' Values are Nothing, Long, Double, String or Byte(); dates are text 'yyyy-MM-dd HH:mm:ss'.
-Imports System.Runtime.InteropServices
 
 Public Class QueryResult
     Public Names As New List(Of String)

@@ -1,6 +1,5 @@
 ' Stands in for SQL Server: the TDS side of one client connection (PRELOGIN, LOGIN7, SQL batch,
 ' RPC sp_executesql, ATTENTION) answering with the tokens System.Data.SqlClient reads.
-Imports System.Net.Sockets
 
 Public Class TdsConnection
     Private ReadOnly _client As TcpClient
