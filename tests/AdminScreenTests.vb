@@ -31,14 +31,13 @@ Public Class AdminScreenTests
     ' and View writes the stored copy, a name outside ASCII included, back to its file.
     <Fact>
     Public Sub PriorReportMarkedAsSentIsRestoredByView()
-        Dim mdi = Start()
+        Start()
         Dim text = "{\rtf1 Report for Zo" & ChrW(235) & " Adams}"
         Dim file = WriteReport("9500_9500_SOAP_2024_01_02_10_11_12_AM.rtf", text)
         Exec("delete from sent_reports where patient_id = 9500")
         swglobals.gnCurrentPatientId = 9500
         Try
-            Click(Field(Of MenuItem)(mdi, "reportConfiguration"))
-            Dim run = mdi.MdiChildren.OfType(Of frmReportConfiguration)().Last()
+            Dim run = OpenRunScreen()
             Click(Field(Of Control)(run, "pbView"))
             Dim frm = Application.OpenForms.OfType(Of ViewGeneratedReports)().Last()
             Dim lv = Field(Of ListView)(frm, "lvExistingReports")

@@ -24,14 +24,10 @@ Public Class DefinitionScreenTests
     ' The Run screen as File > Report Configuration opens it, with report 94 selected, and the
     ' screen its button (btnExplorer or pbConfigure1) opens.
     Private Function FromRunScreen(Of T As Form)(ByVal button As String) As T
-        Dim mdi = Start()
-        Click(Field(Of MenuItem)(mdi, "reportConfiguration"))
-        Dim run = mdi.MdiChildren.OfType(Of frmReportConfiguration)().Last()
-        For Each it As ListViewItem In Field(Of ListView)(run, "lvReportsDisplay").Items
-            it.Selected = (it.SubItems(1).Text = "94")
-        Next
+        Dim run = OpenRunScreen()
+        PickReport(run, 94)
         Click(Field(Of Control)(run, button))
-        Return Activated(mdi.MdiChildren.OfType(Of T)().Last())
+        Return Activated(run.MdiParent.MdiChildren.OfType(Of T)().Last())
     End Function
 
     ' Raises Activated as the window system does when a screen comes to the front (the lists and the

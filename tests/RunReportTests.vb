@@ -32,13 +32,8 @@ Public Class RunReportTests
         Seed()
         swglobals.gnCurrentPatientId = 9200
         swglobals.gnEmployeeId = 9200
-        Directory.CreateDirectory(swglobals.gApplicationDirectory & "output")
-        For Each f In Directory.GetFiles(swglobals.gApplicationDirectory & "output", "9200_*")
-            File.Delete(f)
-        Next
-        Dim mdi = Start()
-        Click(Field(Of MenuItem)(mdi, "reportConfiguration"))
-        Return mdi.MdiChildren.OfType(Of frmReportConfiguration)().Last()
+        ClearOutput("9200_*")
+        Return OpenRunScreen()
     End Function
 
     Private Shared Sub Done(ByVal frm As Form)
@@ -47,34 +42,22 @@ Public Class RunReportTests
         swglobals.gnEmployeeId = 0
     End Sub
 
-    ''' <summary>Selects the report with this id in the list, as a user's click does.</summary>
-    Private Shared Sub Pick(ByVal frm As Form, ByVal rptId As Integer)
-        Dim lv = Field(Of ListView)(frm, "lvReportsDisplay")
-        lv.SelectedItems.Clear()
-        lv.Items.Cast(Of ListViewItem)().First(Function(i) i.SubItems(1).Text = rptId.ToString()).Selected = True
-        Application.DoEvents()
-    End Sub
-
     Private Shared Sub PickCase(ByVal frm As Form, ByVal caseId As Integer)
         Field(Of ComboBox)(frm, "cmbCase").SelectedIndex = Field(Of ArrayList)(frm, "_CaseId").IndexOf(caseId)
     End Sub
-
-    Private Shared Function OutputFile(ByVal pattern As String) As String
-        Return File.ReadAllText(Directory.GetFiles(swglobals.gApplicationDirectory & "output", pattern).Single())
-    End Function
 
     <Fact>
     Public Sub Job2_VisitReportForAnotherVisitWritesHeaderBodyFooterAndLogsTheRun()
         Dim frm = OpenFromMenu()
         Try
-            Pick(frm, 12)
+            PickReport(frm, 12)
             PickCase(frm, 9200)
             Click(Field(Of RadioButton)(frm, "rbOtherVisit"))
             Field(Of ComboBox)(frm, "cmbDates").SelectedIndex = Field(Of ArrayList)(frm, "_VisitIdTable").IndexOf(9200)
             Click(Field(Of Control)(frm, "pbGenerate1"))
 
             Assert.Empty(Shown)
-            Dim rtf = OutputFile("9200_9200_SOAP_*_DATES_2024_05_06.rtf")
+            Dim rtf = ReportText("9200_9200_SOAP_*_DATES_2024_05_06.rtf")
             Assert.StartsWith("{\rtf1", rtf)
             Assert.Contains("Sample Clinic", rtf)                           ' practice header
             Assert.Contains("\pard Tobias Runner\par", rtf)                 ' patient header
@@ -95,7 +78,7 @@ Public Class RunReportTests
     Public Sub Job2_DateRangeJoinsTheCaseVisitsAndNotesInTheRangeInDateOrder()
         Dim frm = OpenFromMenu()
         Try
-            Pick(frm, 12)
+            PickReport(frm, 12)
             PickCase(frm, 9200)
             Field(Of RadioButton)(frm, "rbRange").Checked = True
             Field(Of DateTimePicker)(frm, "dtpFromDate").Value = #5/1/2024#
@@ -103,7 +86,7 @@ Public Class RunReportTests
             Click(Field(Of Control)(frm, "pbGenerate1"))
 
             Assert.Empty(Shown)
-            Dim rtf = OutputFile("9200_*_DATES_2024_05_01_TO_2024_05_20.rtf")
+            Dim rtf = ReportText("9200_*_DATES_2024_05_01_TO_2024_05_20.rtf")
             Dim first = rtf.IndexOf("was seen on 05/06/2024")
             Dim last = rtf.IndexOf("was seen on 05/20/2024")      ' the To day is in the range
             Assert.True(first > 0 And last > first)
@@ -121,7 +104,7 @@ Public Class RunReportTests
     Public Sub Job2_BlankCaseJoinsEveryCaseOfThePatient()
         Dim frm = OpenFromMenu()
         Try
-            Pick(frm, 12)
+            PickReport(frm, 12)
             Field(Of ComboBox)(frm, "cmbCase").SelectedIndex = Field(Of ArrayList)(frm, "_CaseId").Count   ' the blank entry
             Field(Of RadioButton)(frm, "rbRange").Checked = True
             Field(Of DateTimePicker)(frm, "dtpFromDate").Value = #5/15/2024#
@@ -129,7 +112,7 @@ Public Class RunReportTests
             Click(Field(Of Control)(frm, "pbGenerate1"))
 
             Assert.Empty(Shown)
-            Dim rtf = OutputFile("9200_*_DATES_2024_05_15_TO_2024_06_30.rtf")
+            Dim rtf = ReportText("9200_*_DATES_2024_05_15_TO_2024_06_30.rtf")
             Assert.Contains("Tobias Runner was seen on 05/20/2024.", rtf)    ' case 9200
             Assert.Contains("Tobias Runner was seen on 06/03/2024.", rtf)    ' case 9201
         Finally
@@ -141,19 +124,19 @@ Public Class RunReportTests
     Public Sub Job2_RunWithoutReportOrOtherDateShowsItsMessageAndWritesNothing()
         Dim frm = OpenFromMenu()
         Try
-            Pick(frm, 12)
+            PickReport(frm, 12)
             Click(Field(Of Control)(frm, "pbGenerate1"))
-            Dim written = Directory.GetFiles(swglobals.gApplicationDirectory & "output", "9200_*").Length
+            Dim written = Directory.GetFiles(OutputDir, "9200_*").Length
             Dim logged = CInt(Scalar("select count(*) from audit_log where patient_id = 9200"))
 
             Field(Of ListView)(frm, "lvReportsDisplay").SelectedItems.Clear()
             Click(Field(Of Control)(frm, "pbGenerate1"))
-            Pick(frm, 12)
+            PickReport(frm, 12)
             Click(Field(Of RadioButton)(frm, "rbOtherVisit"))
             Click(Field(Of Control)(frm, "pbGenerate1"))
 
             Assert.Equal({"Please select a report to run.", "You have clicked the 'Other' time frame option but you have not selected a date to run this report."}, Shown)
-            Assert.Equal(written, Directory.GetFiles(swglobals.gApplicationDirectory & "output", "9200_*").Length)
+            Assert.Equal(written, Directory.GetFiles(OutputDir, "9200_*").Length)
             Assert.Equal(logged, CInt(Scalar("select count(*) from audit_log where patient_id = 9200")))
         Finally
             Done(frm)
@@ -219,7 +202,7 @@ Public Class RunReportTests
         Exec("insert into report_master (rpt_id, rpt_code, rpt_name, screen_name, rpt_file, visible, seq_no) values (5092, 'RUN92', 'Run test file', 'Run test file', 'run9290.sh', 'Y', 92)")
         Dim frm = Open(New frmReportConfiguration(2))
         Try
-            Pick(frm, 5092)
+            PickReport(frm, 5092)
             Click(Field(Of Control)(frm, "pbGenerate1"))
             For i = 1 To 50
                 If File.Exists(opened) Then Exit For
@@ -231,7 +214,7 @@ Public Class RunReportTests
             Field(Of DateTimePicker)(frm, "dtpToDate").Value = #3/9/2024#
             Dim seen As New List(Of String)
             For Each id In {10000, 10001}
-                Pick(frm, id)
+                PickReport(frm, id)
                 OnDialog = Sub(f)
                                Dim v = CType(f, SchedulerShared.ReportViewer)
                                seen.Add(v.Type.ToString() & " " & v.FromDate & " " & v.ToDate)
@@ -256,7 +239,7 @@ Public Class RunReportTests
         Dim frm = OpenFromMenu()
         Exec("insert into report_titles values (9200, 14, 'Run Title 9200', 'RunTitle9200.rtf', 'Active')")
         Try
-            Pick(frm, 14)
+            PickReport(frm, 14)
             PickCase(frm, 9200)
             Dim rows As New List(Of String)
             OnDialog = Sub(f)
@@ -270,7 +253,7 @@ Public Class RunReportTests
 
             Assert.Equal({"Daily Treatment Note", "Run Title 9200"}, rows)
             Assert.Empty(Shown)
-            Dim rtf = OutputFile("9200_9202_DAILY_*.rtf")
+            Dim rtf = ReportText("9200_9202_DAILY_*.rtf")
             Assert.StartsWith("{\rtf1 Title template 9200: ", rtf)
             Assert.Contains("Run Title 9200", rtf)
             Assert.DoesNotContain("Daily Note", rtf)

@@ -5,7 +5,6 @@
 ''' </summary>
 Public Class RunSubScreenTests
 
-    Private Shared ReadOnly OutputDir As String = swglobals.gApplicationDirectory & "output"
 
     ''' <summary>Patient 9300, its referrer 9301 and patient 9302 (one visit, no x-ray).</summary>
     Private Shared Sub AddPatients()
@@ -32,28 +31,9 @@ Public Class RunSubScreenTests
     ''' <summary>Opens the Run screen from the File menu (origin 1) for a patient, with a report picked.</summary>
     Private Shared Function OpenRun(ByVal patientId As Integer, ByVal rptId As Integer) As frmReportConfiguration
         swglobals.gnCurrentPatientId = patientId
-        Dim mdi = Start()
-        Click(Field(Of MenuItem)(mdi, "reportConfiguration"))
-        Dim frm = mdi.MdiChildren.OfType(Of frmReportConfiguration)().Last()
-        Pick(frm, rptId)
+        Dim frm = OpenRunScreen()
+        PickReport(frm, rptId)
         Return frm
-    End Function
-
-    Private Shared Sub Pick(ByVal frm As frmReportConfiguration, ByVal rptId As Integer)
-        For Each it As ListViewItem In Field(Of ListView)(frm, "lvReportsDisplay").Items
-            it.Selected = (it.SubItems(1).Text = rptId.ToString)
-        Next
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Sub ClearOutput(ByVal pattern As String)
-        Directory.CreateDirectory(OutputDir)
-        For Each f In Directory.GetFiles(OutputDir, pattern) : File.Delete(f) : Next
-    End Sub
-
-    ''' <summary>The text of the one report file written that matches the pattern.</summary>
-    Private Shared Function Output(ByVal pattern As String) As String
-        Return File.ReadAllText(Assert.Single(Directory.GetFiles(OutputDir, pattern)))
     End Function
 
     Private Shared Function Child(Of T As Form)() As T
@@ -76,7 +56,7 @@ Public Class RunSubScreenTests
             Field(Of ComboBox)(cmp, "cmbVisit1").SelectedIndex = 0
             Field(Of ComboBox)(cmp, "cmbVisit2").SelectedIndex = 1
             Click(Field(Of Control)(cmp, "pbCompare"))
-            Dim rtf = Output("9300_9302_CMPV_*")
+            Dim rtf = ReportText("9300_9302_CMPV_*")
             Assert.Contains("Value On \par " & CStr(#3/15/2031#) & " \cell Value On \par " & CStr(#3/1/2031#), rtf)
             Assert.Contains("Overall Pain (0-10) \cell 8 \cell 3\cell", rtf)
             Assert.Contains("X-Ray Description \cell Thoracic view \cell Lumbar series\cell", rtf)
@@ -126,7 +106,7 @@ Public Class RunSubScreenTests
                            Click(Field(Of Control)(f, "pbCompare"))
                        End Sub
             Click(Field(Of Control)(frm, "pbGenerate1"))
-            Dim rtf = Output("9300_9302_CMPEX_*")
+            Dim rtf = ReportText("9300_9302_CMPEX_*")
             Dim prior = rtf.IndexOf("Pain rated 3.")
             Assert.True(prior >= 0)
             Assert.True(rtf.IndexOf("Pain rated 8.") > prior)
@@ -147,7 +127,7 @@ Public Class RunSubScreenTests
             Field(Of RadioButton)(xr, "rbSelection").Checked = True
             For Each it As ListViewItem In Field(Of ListView)(xr, "lvVisits").Items : it.Selected = True : Next
             Click(Field(Of Control)(xr, "pbCompare"))
-            Dim rtf = Output("9300_*_XRAY_*")
+            Dim rtf = ReportText("9300_*_XRAY_*")
             Dim first = rtf.IndexOf("XRays were taken on: " & #3/1/2031#.ToLongDateString & "\b0 \par\par\ Lumbar series")
             Assert.True(first >= 0)
             Assert.True(rtf.IndexOf("XRays were taken on: " & #3/15/2031#.ToLongDateString & "\b0 \par\par\ Thoracic view") > first)
@@ -181,7 +161,7 @@ Public Class RunSubScreenTests
         Try
             Click(Field(Of Control)(frm, "pbGenerate1"))
             Click(Field(Of Control)(Child(Of frmXrayReport)(), "pbCompare"))
-            Dim rtf = Output("9300_*_XRAY_*")
+            Dim rtf = ReportText("9300_*_XRAY_*")
             Assert.Matches("Patient signature\\par\{\\pict\\[a-z]+blip\\picw\d+\\pich\d+", rtf)
         Finally
             swglobals.gSignaturePadAvailable = False
@@ -207,7 +187,7 @@ Public Class RunSubScreenTests
             Field(Of TextBox)(lt, "txtCity").Text = "Lakeside"
             Field(Of ComboBox)(lt, "cmbState").SelectedValue = "WI"
             Click(Field(Of Control)(lt, "pbCreateLetter"))
-            Dim rtf = Output("9300_*_LETTER_*")
+            Dim rtf = ReportText("9300_*_LETTER_*")
             Assert.Contains("Nine Clinic\par " & vbCrLf & "Rita Refnine, MD\par " & vbCrLf & "7 Lake Drive\par " & vbCrLf & "Lakeside, WI 62793", rtf)
             Assert.Contains("RE: Your referral", rtf)
             Assert.Contains("Dear Dr. Refnine, thank you.", rtf)
@@ -232,7 +212,7 @@ Public Class RunSubScreenTests
             Field(Of ComboBox)(lt, "cmbLetters").SelectedIndex = Field(Of ComboBox)(lt, "cmbLetters").FindStringExact("Letter 9301")
             Field(Of ComboBox)(lt, "cmbContacts").SelectedIndex = 0
             Click(Field(Of Control)(lt, "pbCreateLetter"))
-            Assert.Contains("Signed letter.\par \par \par Alex Demo, DC", Output("9300_*_LETTER_*"))
+            Assert.Contains("Signed letter.\par \par \par Alex Demo, DC", ReportText("9300_*_LETTER_*"))
         Finally
             Exec("update system_settings set print_signature = 'Both'")
             Done(frm)
@@ -257,7 +237,7 @@ Public Class RunSubScreenTests
             Assert.Equal({New Drawing.PointF(1, 2)}, points("Headache"))
             Assert.Equal(2, series.Count)
             Click(Field(Of Control)(gr, "pbPrint"))
-            Assert.Contains("{\pict\pngblip", Output("9300_*_GRAPH_*"))
+            Assert.Contains("{\pict\pngblip", ReportText("9300_*_GRAPH_*"))
         Finally
             Done(frm)
         End Try
@@ -272,18 +252,18 @@ Public Class RunSubScreenTests
             Field(Of DateTimePicker)(frm, "dtpFromDate").Value = #2/10/2031#
             Field(Of DateTimePicker)(frm, "dtpToDate").Value = #2/11/2031#
             For Each id In {100, 110, 165}
-                Pick(frm, id)
+                PickReport(frm, id)
                 Click(Field(Of Control)(frm, "pbGenerate1"))
             Next
-            Dim referral = Output("0_0_REFER_*")
+            Dim referral = ReportText("0_0_REFER_*")
             Assert.Contains("Rita Refnine\par " & vbCrLf & "93 Elm Street\par " & vbCrLf & "Springfield, IL 62793", referral)
             Assert.Contains("Dear Dr. Refnine,\par\par" & vbLf & "Thank you for referring Ms. Nora Ninethree", referral.Replace(vbCr, ""))
-            Dim welcome = Output("0_0_WELCOME_*")
+            Dim welcome = ReportText("0_0_WELCOME_*")
             Assert.Contains("Dear Nora,", welcome)
             Assert.Contains("Dear Rita,", welcome)
             Assert.Contains("Thank you for choosing Sample Clinic.", welcome)
             Assert.DoesNotContain("Dear Jane,", welcome)
-            Assert.Contains("Dear Xavier,", Output("0_0_MARKET_*"))
+            Assert.Contains("Dear Xavier,", ReportText("0_0_MARKET_*"))
         Finally
             Done(frm)
         End Try
@@ -301,20 +281,20 @@ Public Class RunSubScreenTests
         Dim frm = Open(New frmReportConfiguration(2))
         Try
             Dim office = Field(Of ComboBox)(frm, "cmbOffice")
-            Pick(frm, 120)
+            PickReport(frm, 120)
             Assert.True(office.Visible)
             Click(Field(Of Control)(frm, "pbGenerate1"))
             Assert.Contains("Please select an office for this report to run.", Shown)
             Assert.Empty(Directory.GetFiles(OutputDir, "0_0_DL_*"))
             office.SelectedIndex = office.FindStringExact("Sample Clinic")
             Click(Field(Of Control)(frm, "pbGenerate1"))
-            Dim rtf = Output("0_0_DL_*")
+            Dim rtf = ReportText("0_0_DL_*")
             Assert.Contains("\b Walking 9300\b0\par" & vbLf & "[__] I walk a mile \par\par [__] I walk a block \par", rtf.Replace(vbCr, ""))
-            Pick(frm, 121)
+            PickReport(frm, 121)
             office.SelectedIndex = office.FindStringExact("Sample Clinic")
             Click(Field(Of Control)(frm, "pbGenerate1"))
-            Assert.StartsWith("{\rtf1\ansi\deff0{\fonttbl{\f0\fswiss Arial;}}" & vbLf & "\pard\plain\f0\fs20 Sample Clinic\par\par", Output("0_0_DLCP_*").Replace(vbCr, ""))
-            Pick(frm, 12)
+            Assert.StartsWith("{\rtf1\ansi\deff0{\fonttbl{\f0\fswiss Arial;}}" & vbLf & "\pard\plain\f0\fs20 Sample Clinic\par\par", ReportText("0_0_DLCP_*").Replace(vbCr, ""))
+            PickReport(frm, 12)
             Assert.False(office.Visible)
         Finally
             Done(frm)
@@ -329,7 +309,7 @@ Public Class RunSubScreenTests
         Dim frm = OpenRun(9300, 200)
         Try
             Click(Field(Of Control)(frm, "pbGenerate1"))
-            Dim rtf = Output("0_0_INTENT_*")
+            Dim rtf = ReportText("0_0_INTENT_*")
             Assert.Contains("Acme Insurance\par " & vbCrLf & "1 Insurance Plaza", rtf)
             Assert.Contains("Patient:" & vbTab & "Ms. Nora Ninethree \par Insured:" & vbTab & "Acme Insurance \par Date of loss:" & vbTab & #2/1/2031#.ToShortDateString & " \par Claim #:" & vbTab & "CLM-9300 \par Policy #:" & vbTab & "POL-9300", rtf)
             Assert.Contains("treating this patient since March 01, 2031.", rtf)

@@ -60,6 +60,35 @@ Public Module TestSupport
         Return form
     End Function
 
+    ''' <summary>The Run screen as File, Report Configuration opens it.</summary>
+    Public Function OpenRunScreen() As frmReportConfiguration
+        Dim mdi = Start()
+        Click(Field(Of MenuItem)(mdi, "reportConfiguration"))
+        Return mdi.MdiChildren.OfType(Of frmReportConfiguration)().Last()
+    End Function
+
+    ''' <summary>Selects only the report with this id in the Run screen's list, as a user's click does.</summary>
+    Public Sub PickReport(ByVal frm As frmReportConfiguration, ByVal rptId As Integer)
+        For Each it As ListViewItem In Field(Of ListView)(frm, "lvReportsDisplay").Items
+            it.Selected = (it.SubItems(1).Text = rptId.ToString)
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>The folder the Run screen writes its reports to.</summary>
+    Public ReadOnly OutputDir As String = swglobals.gApplicationDirectory & "output"
+
+    ''' <summary>Deletes the report files matching the pattern (and makes the folder).</summary>
+    Public Sub ClearOutput(ByVal pattern As String)
+        Directory.CreateDirectory(OutputDir)
+        For Each f In Directory.GetFiles(OutputDir, pattern) : File.Delete(f) : Next
+    End Sub
+
+    ''' <summary>The text of the one report file written that matches the pattern.</summary>
+    Public Function ReportText(ByVal pattern As String) As String
+        Return File.ReadAllText(Assert.Single(Directory.GetFiles(OutputDir, pattern)))
+    End Function
+
     ''' <summary>Clicks a button, or raises Click on any control, as a user's click does.</summary>
     Public Sub Click(ByVal c As Object)
         If TypeOf c Is MenuItem Then
