@@ -28,12 +28,6 @@ Namespace Melralin.Solutions.swdbhelper
             End Using
         End Function
 
-        Public Shared Function ExecuteScalar(ByVal conn As SqlConnection, ByVal type As CommandType, ByVal sql As String, ByVal ParamArray params() As SqlParameter) As Object
-            Using cmd As SqlCommand = Prepare(conn, type, sql, params)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Function
-
     End Class
 
 End Namespace
