@@ -68,12 +68,6 @@ Namespace Melralin.Solutions.swfrmStandardSave
             pnlStandard.Controls.Add(swButtonSave)
         End Sub
 
-        Public ReadOnly Property IsNewRecord As Boolean
-            Get
-                Return _bNew
-            End Get
-        End Property
-
         Public Overridable Function ValidateForm() As Boolean
             Return True
         End Function
