@@ -121,8 +121,9 @@ Partial Public Class frmReportConfiguration
 					PatientGraphing()
 					Cursor = Cursors
 				ElseIf _rptId >= 5000 And _rptId <= 5100 Then
-					' Opens the file of the last selected item with its associated program.
-					System.Diagnostics.Process.Start(fullPath)
+					' Opens the file of the last selected item with its associated program, where the
+					' system has one.
+					Call New main_class().OpenGeneratedReport(fullPath)
 					Cursor = Cursors
 				ElseIf _rptId = 10000 Then
 					'ACR Addendum Operative Report

@@ -198,8 +198,12 @@ Public Class RunReportTests
         File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo opened > """ & opened & """" & vbLf)
         Process.Start("chmod", "+x """ & script & """").WaitForExit()
         File.Delete(opened)
-        Exec("delete from report_master where rpt_id = 5092")
+        Dim rtf = script.Replace(".sh", ".rtf")
+        File.WriteAllText(rtf, "{\rtf1 External}")
+        Exec("delete from report_master where rpt_id in (5092, 5093)")
+        Exec("delete from audit_log where description like 'Run test%'")
         Exec("insert into report_master (rpt_id, rpt_code, rpt_name, screen_name, rpt_file, visible, seq_no) values (5092, 'RUN92', 'Run test file', 'Run test file', 'run9290.sh', 'Y', 92)")
+        Exec("insert into report_master (rpt_id, rpt_code, rpt_name, screen_name, rpt_file, visible, seq_no) values (5093, 'RUN93', 'Run test rtf', 'Run test rtf', 'run9290.rtf', 'Y', 93)")
         Dim frm = Open(New frmReportConfiguration(2))
         Try
             PickReport(frm, 5092)
@@ -209,6 +213,10 @@ Public Class RunReportTests
                 Threading.Thread.Sleep(100)
             Next
             Assert.True(File.Exists(opened))                                ' Reports\<file> was opened
+            ' Mono opens no .rtf: the run is logged and the screen goes on.
+            PickReport(frm, 5093)
+            Click(Field(Of Control)(frm, "pbGenerate1"))
+            Assert.Equal(1, CInt(Scalar("select count(*) from audit_log where description like 'Run test rtf - %'")))
 
             Field(Of DateTimePicker)(frm, "dtpFromDate").Value = #3/7/2024#
             Field(Of DateTimePicker)(frm, "dtpToDate").Value = #3/9/2024#
@@ -226,8 +234,9 @@ Public Class RunReportTests
             Assert.Empty(Shown)
         Finally
             frm.Close()
-            Exec("delete from report_master where rpt_id = 5092")
+            Exec("delete from report_master where rpt_id in (5092, 5093)")
             File.Delete(script)
+            File.Delete(rtf)
             File.Delete(opened)
         End Try
     End Sub
