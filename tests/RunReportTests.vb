@@ -39,7 +39,7 @@ Public Class RunReportTests
     Private Shared Sub Done(ByVal frm As Form)
         If Not frm.IsDisposed Then frm.Close()
         swglobals.gnCurrentPatientId = 1
-        swglobals.gnEmployeeId = 0
+        swglobals.gnEmployeeId = 1
     End Sub
 
     Private Shared Sub PickCase(ByVal frm As Form, ByVal caseId As Integer)

@@ -12,11 +12,20 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub MenuOpensTheRunScreen()
-        Dim mdi = Start()
-        Click(Field(Of MenuItem)(mdi, "reportConfiguration"))
-        Assert.Contains(mdi.MdiChildren, Function(f) TypeOf f Is frmReportConfiguration)
-        For Each f In mdi.MdiChildren : f.Close() : Next
+    Public Sub MenuOpensTheRunScreenForTheSessionPatientWhoseNoteRunIsLogged()
+        Start()
+        Exec("delete from patient_note_run where patient_id = 1")
+        ClearOutput("1_*")
+        Dim frm = OpenRunScreen()
+        Try
+            Assert.Equal("Producing Reports For : Jane Sample", Field(Of Label)(frm, "lblProdRepFor").Text)
+            PickReport(frm, 12)
+            Click(Field(Of Control)(frm, "pbGenerate1"))
+            Assert.Empty(Shown)
+            Assert.Equal(1, CInt(Scalar("select provider_id from patient_note_run where patient_id = 1")))   ' demo_user's provider
+        Finally
+            frm.Close()
+        End Try
     End Sub
 
 End Class

@@ -12,13 +12,14 @@ Namespace Melralin.Solutions.Globals
         Public gDBConnection4 As SqlConnection = NewConnection()
         Public gDBConnection5 As SqlConnection = NewConnection()
 
-        ' ---- Session values
+        ' ---- Session values: the host's logged-in session, here patient 1 (Jane Sample) and
+        ' employee 1 (demo_user) of db/data.sql.
         Public gTimeOffset As Double = 0
         Public gnCurrentPatientId As Integer = 1
-        Public gnCurrentPatientName As String = ""
+        Public gnCurrentPatientName As String = "Jane Sample"
         Public gnCurrentCaseId As Integer = 0
-        Public gnEmployeeId As Integer = 0
-        Public gUserName As String = Environment.UserName
+        Public gnEmployeeId As Integer = 1
+        Public gUserName As String = "demo_user"
         Public gApplicationDirectory As String = ExeDirectory()
         Public gApplicationExeDirectory As String = ExeDirectory()
         Public gTempString1 As String = ""

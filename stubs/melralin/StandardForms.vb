@@ -14,6 +14,8 @@ Namespace Melralin.Solutions.swfrmStandard
 
         Public Sub New()
             MyBase.New()
+            ' The screens are laid out for this font (AutoScaleBaseSize 7 x 17).
+            Font = New Font("Microsoft Sans Serif", 10.5!)
             myDataset = New DataSet
             pnlStandard = New Panel With {.Name = "pnlStandard", .Dock = DockStyle.Left, .Width = 80}
             swButtonClose = New Button With {.Name = "swButtonClose", .Text = "Close", .Location = New Point(11, 10),

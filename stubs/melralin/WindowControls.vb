@@ -13,9 +13,16 @@ Namespace Melralin.Solutions.swWindowControls
         Public Property ZControlId As Integer
     End Class
 
+    ''' <summary>A side-panel button of the standard forms; 64 x 64 where the designer sets no size.</summary>
     Public Class swButtonGeneric
         Inherits Button
         Public Property ZControlId As Integer
+
+        Protected Overrides ReadOnly Property DefaultSize As Size
+            Get
+                Return New Size(64, 64)
+            End Get
+        End Property
     End Class
 
     Public Class swGroupBox
