@@ -646,6 +646,8 @@ Format(CDate(dtpFromDate.Text), "yyyy_MM_dd") & "_TO_" & Format(CDate(dtpToDate.
                         Exit Sub
                     End If
                 End If
+                ' No to the overwrite prompt keeps the existing file, and nothing is written.
+                If Not bOverwrite And Not _bGlobalExport Then Exit Sub
                 Debug.WriteLine("Start Write to disk: " & Now.ToLongTimeString())
                 'Save the file to disk.
                 'writing file information to the directory.

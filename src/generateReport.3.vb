@@ -342,7 +342,9 @@ Partial Public Class generateReport
                 objReader.Close()
 
                 ' Reports 30 and 18 compare against a prior visit, so its values are loaded into
-                ' _hashTablePrior as well.
+                ' _hashTablePrior as well. It starts empty on every call, as the unit and label keys
+                ' below are added to it each time.
+                _hashTablePrior.Clear()
                 If reportId = 30 Or reportId = 18 Then
                     ' Without a prior visit from the caller, report 30 takes the patient's first
                     ' initial visit, or else the current visit.

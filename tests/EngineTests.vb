@@ -123,13 +123,14 @@ Public Class EngineTests
     <Fact>
     Public Sub SaveReportPartWritesOneSectionAndUpdatesItsRow()
         Seed()
-        Call New generateReport().SaveReportPart(9100, 9100, 9100, 1, 0)
+        Dim engine As New generateReport()                                  ' one engine for both calls
+        engine.SaveReportPart(9100, 9100, 9100, 1, 0)
         Assert.True(Shown.Count = 0, String.Join(vbLf, Shown))
         Dim subjective = CStr(Scalar("select subjective_text from visit_output where visit_id = 9100 and patient_id = 9100 and row_version = 1"))
         Assert.Contains("From Lakeside, WI", subjective)
         Assert.DoesNotContain("No imaging", subjective)
 
-        Call New generateReport().SaveReportPart(9100, 9100, 9100, 2, 0)
+        engine.SaveReportPart(9100, 9100, 9100, 2, 0)
         Assert.True(Shown.Count = 0, String.Join(vbLf, Shown))
         Assert.Equal(1, CInt(Scalar("select count(*) from visit_output where visit_id = 9100")))
         Assert.Equal(subjective, CStr(Scalar("select subjective_text from visit_output where visit_id = 9100 and row_version = 2")))

@@ -144,6 +144,29 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
+    Public Sub Job2_AnExistingReportFileIsKeptOnNoAndReplacedOnYes()
+        Dim frm = OpenFromMenu()
+        Try
+            PickReport(frm, 12)
+            Click(Field(Of Control)(frm, "pbGenerate1"))
+            ' Names hold the time to the second: a file for each of the next seconds meets the next runs.
+            Dim parts = RegularExpressions.Regex.Match(Path.GetFileName(Assert.Single(Directory.GetFiles(OutputDir, "9200_*"))), "^(.*_SOAP_).*(_DATES_.*)$").Groups
+            Dim names = Enumerable.Range(0, 10).Select(Function(s) Path.Combine(OutputDir, parts(1).Value & Format(Now.AddSeconds(s), "yyyy_MM_dd_hh_mm_ss_tt") & parts(2).Value)).ToList()
+            For Each n In names : File.WriteAllText(n, "kept") : Next
+
+            Answer = DialogResult.No
+            Click(Field(Of Control)(frm, "pbGenerate1"))
+            Assert.Equal({"The file already exists, Do you want to overwrite.....!!"}, Shown)
+            Assert.All(names, Sub(n) Assert.Equal("kept", File.ReadAllText(n)))
+            Answer = DialogResult.Yes
+            Click(Field(Of Control)(frm, "pbGenerate1"))
+            Assert.Single(names, Function(n) File.ReadAllText(n).StartsWith("{\rtf1"))
+        Finally
+            Done(frm)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Job3_CallerRunsByOfficeForTheRangeAndExportsToTheGivenPath()
         Seed()
         Dim dir = Path.Combine(Path.GetTempPath(), "runreport9200") & "\"

@@ -30,6 +30,7 @@ Namespace SchedulerShared
         End Function
 
         Public Sub New(ByVal type As ReportType, ByVal report As C1.C1Report.C1Report, ByVal fromDate As String, ByVal toDate As String)
+            GC.SuppressFinalize(Me)   ' shown with ShowDialog and never disposed, as swfrmStandard
             Me.Type = type
             Me.Report = report
             Me.FromDate = fromDate

@@ -16,6 +16,9 @@ Namespace Melralin.Solutions.swfrmStandard
             MyBase.New()
             ' The screens are laid out for this font (AutoScaleBaseSize 7 x 17).
             Font = New Font("Microsoft Sans Serif", 10.5!)
+            ' A screen shown with ShowDialog is never disposed; no finalizer disposes it after its
+            ' font is gone either.
+            GC.SuppressFinalize(Me)
             myDataset = New DataSet
             pnlStandard = New Panel With {.Name = "pnlStandard", .Dock = DockStyle.Left, .Width = 80}
             swButtonClose = New Button With {.Name = "swButtonClose", .Text = "Close", .Location = New Point(11, 10),
