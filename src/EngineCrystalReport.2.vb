@@ -1,5 +1,5 @@
 ''' <summary>
 ''' This declaration adds no members of its own.
 ''' </summary>
-Public Class EngineCrystalReport
+Partial Public Class EngineCrystalReport
 End Class
