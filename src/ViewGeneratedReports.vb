@@ -150,15 +150,17 @@ Public Class ViewGeneratedReports
 
             Dim sTempKey As String
             Dim sKey As String
+            Dim alShownKeys As New ArrayList
 
             For Each sSubString As String In alDirectories
                 Dim bIsMarked As Boolean = False
                 Dim sSubStringArray() As String = sSubString.Split(sElementDelimiter)
 
-                ' Only the immediately preceding entry is compared. A sent record sorts just
-                ' before the output file that has the same path and the same second, so the file's
+                ' Every entry already listed is compared, keyed on second and path. Sent records
+                ' of a second sort before all output files of that second, so the file's
                 ' duplicate row is dropped and the row shows as marked.
-                If sSubStringArray(1) <> sTempKey Then
+                sTempKey = sSubStringArray(0).Substring(0, sSubStringArray(0).Length - 1) + "," + sSubStringArray(1)
+                If Not alShownKeys.Contains(sTempKey) Then
                     ' the date element still carries the "u" format suffix and the sent flag
                     sKey = sSubStringArray(0).Substring(0, sSubStringArray(0).Length - 2)
                     dtDate = Convert.ToDateTime(sKey)
@@ -216,13 +218,12 @@ Public Class ViewGeneratedReports
 
                 End If
 
-                sTempKey = sSubStringArray(1)
+                alShownKeys.Add(sTempKey)
             Next
 
         Catch exp As Exception
-            ' Failures are only written to the console, so the list may stay partly filled with no
-            ' message.
-            Console.WriteLine("The process failed: {0}", exp.ToString())
+            ' Failures are shown in a message, and the list may stay partly filled.
+            MessageBox.Show("The process failed: " + exp.ToString())
         Finally
         End Try
     End Sub
@@ -257,6 +258,7 @@ Public Class ViewGeneratedReports
                 Else
                     MessageBox.Show("There was a problem opening this report.  Please try again.")
                     ' A missing sent record stops the rest of the selection as well.
+                    drCurrent.Close()
                     Exit Sub
                 End If
                 drCurrent.Close()
@@ -412,6 +414,7 @@ Public Class ViewGeneratedReports
                     vFile.Close()
                 Else
                     MessageBox.Show("There was a problem opening this report.  Please try again.")
+                    drCurrent.Close()
                     Exit Sub
                 End If
                 drCurrent.Close()

@@ -72,6 +72,7 @@ Public Class AdminScreenTests
         Exec("delete from sent_reports where patient_id = 9501")
         Dim sent = WriteReport("9501_1_SOAP_2024_02_01_09_00_00_AM.rtf", "{\rtf1 a}")
         Dim unsent = WriteReport("9501_1_DAILY_2024_02_02_09_00_00_AM_DATES_2024_02_02.rtf", "{\rtf1 b}")
+        Dim sameSecond = WriteReport("9501_2_SOAP_2024_02_01_09_00_00_AM.rtf", "{\rtf1 c}")
         Dim frm = Open(New ViewGeneratedReports(9501, "Test Patient"))
         Dim lv = Field(Of ListView)(frm, "lvExistingReports")
         Dim delete = Field(Of ContextMenu)(lv, "ZMyContextMenu").MenuItems(0)
@@ -84,6 +85,14 @@ Public Class AdminScreenTests
         Click(delete)
         Assert.True(File.Exists(Output & sent))
         Assert.Equal(1, Scalar("select count(*) from sent_reports where patient_id = 9501"))
+        Assert.Equal({"Please select one row before trying to Mark a report.",
+                      "You cannot delete a report that has been sent out."}, Shown)
+        frm.Close()                   ' opened again, the marked report is listed once, beside another of its second
+        frm = Open(New ViewGeneratedReports(9501, "Test Patient"))
+        lv = Field(Of ListView)(frm, "lvExistingReports")
+        delete = Field(Of ContextMenu)(lv, "ZMyContextMenu").MenuItems(0)
+        Answer = DialogResult.Yes
+        Assert.Equal("Y", Row(lv, sent).SubItems(2).Text)
 
         SelectOnly(lv, Row(lv, sent))
         Click(Field(Of Control)(frm, "pbMarkUnmark"))
@@ -93,12 +102,11 @@ Public Class AdminScreenTests
         SelectOnly(lv, Row(lv, unsent))
         Click(delete)
         Assert.False(File.Exists(Output & unsent))
-        Assert.Equal({"Please select one row before trying to Mark a report.",
-                      "You cannot delete a report that has been sent out.",
-                      "Are you sure you with to unmark this report as having been sent out?",
+        Assert.Equal({"Are you sure you with to unmark this report as having been sent out?",
                       "Are you sure you with to delete the selected Report?"}, Shown)
         frm.Close()
         File.Delete(Output & sent)
+        File.Delete(Output & sameSecond)
     End Sub
 
     ' Job 17: File > Report Administration shows report_admin; Save writes it and the chosen logo,
