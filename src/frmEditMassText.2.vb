@@ -32,12 +32,17 @@ Partial Public Class frmEditMassText
 
         dr = sc.ExecuteReader()
         Dim ssc1 As SqlCommand
-        Dim ssr1 As SqlDataReader
+        Dim ssr1 As SqlDataReader = Nothing
+        Dim seen As New System.Collections.Generic.List(Of String)
         ' The outer reader still holds gDBConnection1, so the subsection lookup runs on a second
         ' connection. gDBConnection1 must already be open on entry.
+        Try
         gDBConnection2.Open()
 
         Do While dr.Read
+            Dim key As String = dr("label_id").ToString & "|" & dr("lang_id").ToString & "|" & dr("custom_txt_id").ToString
+            If seen.Contains(key) Then Continue Do
+            seen.Add(key)
             gridRow = C1FlexGrid1.Rows.Add
             C1FlexGrid1(i, 0) = dr("label_id")
             C1FlexGrid1(i, 1) = dr("lang_id")
@@ -65,8 +70,11 @@ Partial Public Class frmEditMassText
             i = i + 1
         Loop
 
-        dr.Close()
-        gDBConnection2.Close()
+        Finally
+            If ssr1 IsNot Nothing Then ssr1.Close()
+            dr.Close()
+            gDBConnection2.Close()
+        End Try
     End Sub
 
     Private Sub C1FlexGrid1_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles C1FlexGrid1.AfterEdit
@@ -133,6 +141,7 @@ Partial Public Class frmEditMassText
                 tb.SelectionStart = _Position
                 tb.SelectionLength = 0
                 tb.Text = tb.Text.Insert(tb.SelectionStart, ControlChars.Tab)
+                tb.SelectionStart = _Position + 1
             End If
         End If
     End Sub
@@ -148,8 +157,8 @@ Partial Public Class frmEditMassText
             If Not tb Is Nothing Then
                 tb.SelectionStart = _Position
                 tb.SelectionLength = 0
-                ' Only a line feed is inserted here, not CrLf.
-                tb.Text = tb.Text.Insert(tb.SelectionStart, ControlChars.Lf)
+                tb.Text = tb.Text.Insert(tb.SelectionStart, ControlChars.CrLf)
+                tb.SelectionStart = _Position + 2
             End If
         End If
     End Sub
