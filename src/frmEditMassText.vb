@@ -43,6 +43,7 @@ Public Class frmEditMassText
 
         i1 = New SqlClient.SqlCommand(sql, gDBConnection1)
 
+        Try
         reader1 = i1.ExecuteReader
 
         ' gDBConnection1 still has reader1 open, so the sub-section query for each label runs on a
@@ -86,8 +87,11 @@ Public Class frmEditMassText
             RowCtr += 1
         End While
 
-        reader1.Close()
-        gDBConnection2.Close()
+        Finally
+            If Not reader2 Is Nothing Then reader2.Close()
+            If Not reader1 Is Nothing Then reader1.Close()
+            gDBConnection2.Close()
+        End Try
 
     End Sub
 
@@ -169,6 +173,7 @@ Public Class frmEditMassText
                 tb1.SelectionStart = _Position
                 tb1.SelectionLength = 0
                 tb1.Text = tb1.Text.Insert(tb1.SelectionStart, vbTab)
+                tb1.SelectionStart = _Position + 1
 
             End If
 
@@ -190,7 +195,8 @@ Public Class frmEditMassText
             If Not tb1 Is Nothing Then
                 tb1.SelectionStart = _Position
                 tb1.SelectionLength = 0
-                tb1.Text = tb1.Text.Insert(tb1.SelectionStart, vbLf)
+                tb1.Text = tb1.Text.Insert(tb1.SelectionStart, vbCrLf)
+                tb1.SelectionStart = _Position + 2
 
             End If
 

@@ -264,7 +264,7 @@ Public Class DefinitionScreenTests
         CType(g.Editor, TextBox).Text &= "!"
         update.Focus() : Application.DoEvents()
         Click(update)
-        Assert.Equal(vbLf & "Hi" & vbTab & "!", Scalar("select label_desc from report_custom_label where label_id = 9421 and lang_id = 1 and custom_txt_id = 2"))
+        Assert.Equal(vbCrLf & "Hi" & vbTab & "!", Scalar("select label_desc from report_custom_label where label_id = 9421 and lang_id = 1 and custom_txt_id = 2"))
         Assert.Equal("Hello", Scalar("select label_desc from report_custom_label where label_id = 9421 and lang_id = 1 and custom_txt_id = 1"))
     End Sub
 
