@@ -17,6 +17,10 @@ Public Class frmPatientGraphing
     ''' relies on that to look up the case id by SelectedIndex.
     ''' </summary>
     Dim list As New DataTable()
+    ''' <summary>
+    ''' Width given to the print copy on every graph.
+    ''' </summary>
+    Dim print_width As Integer
 
     Public Sub New()
 
@@ -24,6 +28,7 @@ Public Class frmPatientGraphing
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        print_width = C1Chart2.Width + 50
 
         ' Make chart blank
         C1Chart1.Reset()
@@ -53,6 +58,7 @@ Public Class frmPatientGraphing
         Else
             Exit Sub
         End If
+        If cmbCase.SelectedValue Is Nothing Then Exit Sub
         GenerateGraph(Header, Yaxis)
     End Sub
 
@@ -139,10 +145,10 @@ Public Class frmPatientGraphing
             C1Chart1.BackColor = Color.White
             C1Chart1.Style.BackColor = Color.White
 
-            ' C1Chart2 is the hidden print copy. Width is added to rather than set, so it goes
-            ' 624, 674, 724 over successive graphs.
+            ' C1Chart2 is the hidden print copy. Its width is 50 more than the design width,
+            ' the same on every graph.
             C1Chart2.Height = 550
-            C1Chart2.Width += 50
+            C1Chart2.Width = print_width
         End With
 
         ' This copies the finished screen chart into the print copy; it must stay after all
@@ -222,7 +228,7 @@ Public Class frmPatientGraphing
             str &= " from visits a, soap b"
             str &= " where patient_id = " & gnCurrentPatientId.ToString
             str &= " and case_id = " & cmbCase.SelectedValue.ToString
-            str &= " and visit_date between '" & cmbFromDt.Text.Trim & "' and '" & cmbToDt.Text.Trim & "'"
+            str &= " and visit_date between '" & cmbFromDt.Text.Trim.Replace("'", "''") & "' and '" & cmbToDt.Text.Trim.Replace("'", "''") & "'"
             ' *= is the SQL Server outer join, so visits with no matching row still return a
             ' row with a NULL value.
             str &= " and a.visit_id *= b.visit_id "
@@ -232,7 +238,7 @@ Public Class frmPatientGraphing
             str &= " from visits a, phys_exam_additional_details b"
             str &= " where patient_id = " & gnCurrentPatientId.ToString
             str &= " and case_id = " & cmbCase.SelectedValue.ToString
-            str &= " and visit_date between '" & cmbFromDt.Text.Trim & "' and '" & cmbToDt.Text.Trim & "'"
+            str &= " and visit_date between '" & cmbFromDt.Text.Trim.Replace("'", "''") & "' and '" & cmbToDt.Text.Trim.Replace("'", "''") & "'"
             str &= " and a.visit_id *= b.visit_id "
             str &= " and b.column_name = '" & column & "'"
             str &= " order by visit_date"
@@ -271,7 +277,7 @@ Public Class frmPatientGraphing
         ' the counts agree.
         SQL = "select visit_date from visits where patient_id = " & gnCurrentPatientId.ToString
         SQL &= " and case_id = " & cmbCase.SelectedValue.ToString
-        SQL &= " and visit_date between '" & cmbFromDt.Text.Trim & "' and '" & cmbToDt.Text.Trim & "'"
+        SQL &= " and visit_date between '" & cmbFromDt.Text.Trim.Replace("'", "''") & "' and '" & cmbToDt.Text.Trim.Replace("'", "''") & "'"
         SQL &= " order by visit_date"
         rs = dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, SQL)
         While rs.Read
