@@ -11,6 +11,7 @@ Partial Public Class frmPatientGraphing
     ''' </summary>
     Private hole_value As Single = Single.MaxValue
     Private list As New DataTable
+    Private printWidth As Integer
     Public Event PrintGraph(ByVal img As System.Drawing.Image)
 
     Public Sub New()
@@ -21,6 +22,7 @@ Partial Public Class frmPatientGraphing
 
         'Add any initialization after the InitializeComponent() call
         C1Chart1.Reset()
+        printWidth = C1Chart2.Width + 50
         ' Runs during construction, so gnCurrentPatientId must already hold the patient before
         ' this form is created.
         LoadCases()
@@ -44,6 +46,7 @@ Partial Public Class frmPatientGraphing
         Else
             Exit Sub
         End If
+        If cmbCase.SelectedValue Is Nothing Then Exit Sub
         GenerateGraph(header, yaxis)
     End Sub
 
@@ -125,7 +128,7 @@ Partial Public Class frmPatientGraphing
         ' C1Chart2 is the hidden copy that gets printed, so its size, not C1Chart1's, sets the
         ' printed image.
         C1Chart2.Height = 550
-        C1Chart2.Width = C1Chart2.Width + 50
+        C1Chart2.Width = printWidth
         ' The copy is taken last so the printed chart carries every setting and series applied
         ' above.
         C1Chart2.LoadChartFromString(C1Chart1.SaveChartToString())
@@ -193,20 +196,26 @@ Partial Public Class frmPatientGraphing
         cnt = 0
         Dim strQuery As String = "select visit_date from visits where patient_id = @patientId"
         strQuery &= " and case_id = @caseId"
-        ' BETWEEN includes both end dates. The dates are sent as the combo text.
-        strQuery &= " and visit_date between @fromDt and @toDt"
+        ' Both end dates are included, whatever the time of day. The dates are sent as date values.
+        strQuery &= " and visit_date >= @fromDt and visit_date < @toDt"
         strQuery &= " order by visit_date"
         Dim rdr As SqlDataReader = dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, strQuery, _
             New SqlParameter("@patientId", gnCurrentPatientId), _
             New SqlParameter("@caseId", cmbCase.SelectedValue), _
-            New SqlParameter("@fromDt", cmbFromDt.Text.Trim), _
-            New SqlParameter("@toDt", cmbToDt.Text.Trim))
+            New SqlParameter("@fromDt", VisitDateParam(cmbFromDt.Text, 0)), _
+            New SqlParameter("@toDt", VisitDateParam(cmbToDt.Text, 1)))
         While rdr.Read
             cnt += 1
         End While
         rdr.Close()
         area.AxisX.Max = cnt
     End Sub
+
+    Private Function VisitDateParam(ByVal text As String, ByVal addDays As Integer) As Object
+        Dim d As DateTime
+        If DateTime.TryParse(text.Trim, d) Then Return d.Date.AddDays(addDays)
+        Return DBNull.Value
+    End Function
 
     ''' <summary>
     ''' Loads the current patient's cases, highest case_id first, into list. Binding the combo
@@ -285,7 +294,7 @@ Partial Public Class frmPatientGraphing
             str &= " from visits a, soap b"
             str &= " where patient_id = " & gnCurrentPatientId.ToString
             str &= " and case_id = " & cmbCase.SelectedValue.ToString
-            str &= " and visit_date between '" & cmbFromDt.Text.Trim & "' and '" & cmbToDt.Text.Trim & "'"
+            str &= " and visit_date >= @fromDt and visit_date < @toDt"
             ' *= is the SQL Server outer join, so visits with no matching row still return a
             ' row with a NULL value.
             str &= " and a.visit_id *= b.visit_id "
@@ -295,13 +304,15 @@ Partial Public Class frmPatientGraphing
             str &= " from visits a, phys_exam_additional_details b"
             str &= " where patient_id = " & gnCurrentPatientId.ToString
             str &= " and case_id = " & cmbCase.SelectedValue.ToString
-            str &= " and visit_date between '" & cmbFromDt.Text.Trim & "' and '" & cmbToDt.Text.Trim & "'"
+            str &= " and visit_date >= @fromDt and visit_date < @toDt"
             str &= " and a.visit_id *= b.visit_id "
             str &= " and b.column_name = '" & column & "'"
             str &= " order by visit_date"
         End If
 
-        rs = dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, str)
+        rs = dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, str, _
+            New SqlParameter("@fromDt", VisitDateParam(cmbFromDt.Text, 0)), _
+            New SqlParameter("@toDt", VisitDateParam(cmbToDt.Text, 1)))
 
         ' Example: levels 3, NULL, 5 give (1,3), (2,hole), (3,5), and the middle point is not
         ' drawn.

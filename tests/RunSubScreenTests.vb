@@ -223,6 +223,7 @@ Public Class RunSubScreenTests
     Public Sub GraphDrawsTheTickedMeasuresAndPrintsTheChart()
         AddPatients()
         ClearOutput("9300_*_GRAPH_*")
+        Exec("update visits set visit_date = '2031-03-15 10:30:00' where visit_id = 9302")   ' a visit at a time of day on the To day
         Dim frm = OpenRun(9300, 75)
         Try
             Click(Field(Of Control)(frm, "pbGenerate1"))
