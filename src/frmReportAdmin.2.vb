@@ -89,7 +89,7 @@ Public Class frmReportAdmin
         Catch ex As Exception
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
         Finally
-            sdread.Close()
+            If sdread IsNot Nothing Then sdread.Close()
             selectCmd.Dispose()
         End Try
 
@@ -180,8 +180,8 @@ Public Class frmReportAdmin
     End Function
 
     ''' <summary>
-    ''' Removes every row of the named table. Only literal table names are passed in. Neither caller
-    ''' stops when this returns False.
+    ''' Removes every row of the named table. Only literal table names are passed in. addRecord does
+    ''' not stop when this returns False.
     ''' </summary>
     Private Function deleteRecord(ByVal tableName As String) As Boolean
         Dim deleteCmd As SqlCommand
@@ -334,14 +334,26 @@ Public Class frmReportAdmin
 
         End If
 
-        ' The delete runs before the insert, so the table keeps at most one row. If addRecord then
-        ' fails, report_admin stays empty until the next successful save.
-        deleteRecord("report_admin")
-        If addRecord() = True Then
-            MessageBox(Me.Handle, "Data is updated successfully ..!!", Me.Text, 64)
-        Else
+        ' The delete runs before the insert, so the table keeps at most one row. Both run in one
+        ' transaction, so if either fails the previous settings and image are kept.
+        Dim tranCmd As New SqlCommand("BEGIN TRANSACTION", gDBConnection1)
+        Try
+            tranCmd.ExecuteNonQuery()
+            If deleteRecord("report_admin") = True AndAlso addRecord() = True Then
+                tranCmd.CommandText = "COMMIT TRANSACTION"
+                tranCmd.ExecuteNonQuery()
+                MessageBox(Me.Handle, "Data is updated successfully ..!!", Me.Text, 64)
+            Else
+                tranCmd.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION"
+                tranCmd.ExecuteNonQuery()
+                MessageBox(Me.Handle, "Error in saving ..!!", Me.Text, 64)
+            End If
+        Catch ex As Exception
+            Debug.WriteLine("Error in saving " & ex.Message)
             MessageBox(Me.Handle, "Error in saving ..!!", Me.Text, 64)
-        End If
+        Finally
+            tranCmd.Dispose()
+        End Try
 
     End Sub
 
@@ -457,6 +469,8 @@ Public Class frmReportAdmin
             PBImageDisplay.Update()
         Catch ex As ArgumentNullException
             Debug.WriteLine("There is no image")
+        Finally
+            g.Dispose()
         End Try
 
     End Sub
@@ -475,17 +489,18 @@ Public Class frmReportAdmin
             Dim fileReader As New StreamReader(fileStream)
             Dim imageByte(fileStream.Length - 1) As Byte
             fileStream.Read(imageByte, 0, fileStream.Length)
+            fileReader.Close()
             insertText = "INSERT INTO report_image(image_name,image) values(@imageName,@imageFile)"
             insertCmd = New SqlCommand(insertText, gDBConnection1)
             insertCmd.Parameters.Add("@imageName", SqlDbType.VarChar, 50).Value = imageName
-            insertCmd.Parameters.Add("@imageFile", SqlDbType.Image, fileStream.Length).Value = imageByte
+            insertCmd.Parameters.Add("@imageFile", SqlDbType.Image, imageByte.Length).Value = imageByte
             insertCmd.ExecuteNonQuery()
 
         Catch ex As Exception
             retValue = False
             Debug.WriteLine("Exception " & ex.Message)
         Finally
-            insertCmd.Dispose()
+            If insertCmd IsNot Nothing Then insertCmd.Dispose()
         End Try
 
         Return retValue
