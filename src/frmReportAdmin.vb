@@ -8,6 +8,10 @@ Public Class frmReportAdmin
     ''' Created only for the open-with list load and released straight after.
     ''' </summary>
     Dim mainClass As main_class
+    ''' <summary>
+    ''' Set only while a save runs, so the delete and insert statements commit or roll back together.
+    ''' </summary>
+    Dim saveTransaction As SqlTransaction
 
 #Region "Functions/Subs"
     ''' <summary>
@@ -103,9 +107,10 @@ Public Class frmReportAdmin
             Loop
         Catch ex As Exception
             Debug.WriteLine("Exception ..!!!! " + ex.Message)
+            MessageBox(Handle, "The stored report settings could not be read ..!!", Me.Text, vbOKOnly + vbInformation)
         Finally
-            sqlReader.Close()
-            sqlComm.Dispose()
+            If sqlReader IsNot Nothing Then sqlReader.Close()
+            If sqlComm IsNot Nothing Then sqlComm.Dispose()
         End Try
     End Function
 
@@ -197,6 +202,7 @@ Public Class frmReportAdmin
 
         Try
             sqlCommand1 = New SqlCommand(sqlString, gDBConnection1)
+            sqlCommand1.Transaction = saveTransaction
             sqlCommand1.Parameters.AddWithValue("@logoFile", Me.txtLFile.Text.Trim)
             sqlCommand1.Parameters.AddWithValue("@closingText", Me.txtCloseing.Text.Trim)
             sqlCommand1.Parameters.AddWithValue("@footerText", Me.txtFooter.Text.Trim)
@@ -223,6 +229,7 @@ Public Class frmReportAdmin
         Dim sqlString As String = "Delete from " & tableName
         Try
             sqlCommand1 = New SqlCommand(sqlString, gDBConnection1)
+            sqlCommand1.Transaction = saveTransaction
             sqlCommand1.ExecuteNonQuery()
             deleteRecord = True
         Catch ex As Exception
@@ -364,10 +371,29 @@ Public Class frmReportAdmin
                 Exit Sub
             End If
         End If
+        Try
+            saveTransaction = gDBConnection1.BeginTransaction()
+        Catch ex As Exception
+            Debug.WriteLine("Error in updating the value " + ex.Message)
+            MessageBox(Handle, "Error in saving ..!!", Me.Text, vbOKOnly + vbInformation)
+            Exit Sub
+        End Try
         ' delete all the records in the table
-        deleteRecord("report_admin")
         ' insert the current data 
-        If addRecord() Then
+        Dim saved As Boolean = deleteRecord("report_admin") AndAlso addRecord()
+        Try
+            If saved Then
+                saveTransaction.Commit()
+            Else
+                saveTransaction.Rollback()
+            End If
+        Catch ex As Exception
+            Debug.WriteLine("Error in updating the value " + ex.Message)
+            saved = False
+        Finally
+            saveTransaction = Nothing
+        End Try
+        If saved Then
             MessageBox(Handle, "Data is updated successfully ..!!", Me.Text, vbOKOnly + vbInformation)
         Else
             MessageBox(Handle, "Error in saving ..!!", Me.Text, vbOKOnly + vbInformation)
@@ -385,7 +411,9 @@ Public Class frmReportAdmin
             logoFileName = Me.openImage.FileName
             If Not logoFileName.Trim = "" Then
                 Me.txtLFile.Text = logoFileName.Trim
+                Dim oldImage As Image = Me.PBImageDisplay.Image
                 Me.PBImageDisplay.Image = Image.FromFile(logoFileName)
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 DisplayScrollBars()
                 SetScrollBarValues()
             End If
@@ -485,20 +513,24 @@ Public Class frmReportAdmin
             Me.PBImageDisplay.Update()
         Catch ex As ArgumentNullException
             Debug.WriteLine("There is no image")
+        Finally
+            g.Dispose()
         End Try
 
     End Sub 'HandleScroll
 
     Private Function addImage(ByVal imageName As String, ByVal imageFile As String) As Boolean
         Dim sqlCommand1 As SqlCommand
+        Dim fs As FileStream
         addImage = True
         Try
-            Dim fs As New FileStream(imageFile, FileMode.Open, FileAccess.Read, FileShare.Read)
+            fs = New FileStream(imageFile, FileMode.Open, FileAccess.Read, FileShare.Read)
             Dim s As New StreamReader(fs)
             Dim imageData(CInt(fs.Length - 1)) As Byte
             fs.Read(imageData, 0, fs.Length)
             Dim sqlString As String = "INSERT INTO report_image(image_name,image) values(@imageName,@imageFile)"
             sqlCommand1 = New SqlCommand(sqlString, gDBConnection1)
+            sqlCommand1.Transaction = saveTransaction
             sqlCommand1.Parameters.Add("@imageName", SqlDbType.VarChar, 50).Value = imageName
             sqlCommand1.Parameters.Add("@imageFile", SqlDbType.Image, CInt(fs.Length())).Value = imageData
             sqlCommand1.ExecuteNonQuery()
@@ -506,7 +538,8 @@ Public Class frmReportAdmin
             addImage = False
             Debug.WriteLine("Exception " + ex.Message)
         Finally
-            sqlCommand1.Dispose()
+            If sqlCommand1 IsNot Nothing Then sqlCommand1.Dispose()
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Function
 #End Region

@@ -137,7 +137,14 @@ Public Class AdminScreenTests
             frm = mdi.MdiChildren.OfType(Of frmReportAdmin)().Last()
             Assert.Equal("Yours, the clinic", Field(Of TextBox)(frm, "txtCloseing").Text)
             Assert.True(Field(Of RadioButton)(frm, "rbRHRight").Checked)
+            ' A logo moved away after Browse fails the save, and the saved settings stay.
+            Field(Of TextBox)(frm, "txtCloseing").Text = "Lost"
+            Field(Of OpenFileDialog)(frm, "openImage").FileName = logo & ".moved"
+            Click(Field(Of Control)(frm, "pbSave2"))
             frm.Close()
+            Assert.Equal({"Data is updated successfully ..!!", "Error in saving ..!!"}, Shown)
+            Assert.Equal(1, Scalar("select count(*) from report_admin where closeing_text = 'Yours, the clinic'"))
+            Assert.Equal(File.ReadAllBytes(logo), CType(Scalar("select image from report_image"), Byte()))
         Finally
             Exec("update report_admin set closeing_text = @p0, report_heading_align = 2, logo_file = 'logo.png'", closing)
             Exec("delete from report_image")

@@ -1,5 +1,5 @@
 ' Stands in for SQL Server: the TDS side of one client connection (PRELOGIN, LOGIN7, SQL batch,
-' RPC sp_executesql, ATTENTION) answering with the tokens System.Data.SqlClient reads.
+' RPC sp_executesql, ATTENTION, transaction manager) answering with the tokens System.Data.SqlClient reads.
 
 Public Class TdsConnection
     Private ReadOnly _client As TcpClient
@@ -36,6 +36,7 @@ Public Class TdsConnection
                         Case 1 : SqlBatchRequest(data, w)
                         Case 3 : Rpc(data, w)
                         Case 6 : w.Done(&HFD, &H20, 0, 0)
+                        Case 14 : TransactionManager(data, w)
                         Case Else : Throw New Exception("unsupported TDS request " & type)
                     End Select
                 Catch ex As Exception When Not TypeOf ex Is IOException
@@ -49,6 +50,7 @@ Public Class TdsConnection
         Catch ex As Exception
             Console.Error.WriteLine("connection error: " & ex.ToString)
         Finally
+            If _inTran Then EndTransaction(False)
             _client.Close()
         End Try
     End Sub
@@ -168,6 +170,34 @@ Public Class TdsConnection
         Else
             w.ErrorToken("Could not find stored procedure '" & proc & "'.") : w.Done(&HFE, 2, 0, 0)
         End If
+    End Sub
+
+    ' Begin (5), commit (7) and rollback (8). The connection keeps the database lock from begin
+    ' to commit or rollback, so other connections wait as they would on locked rows.
+    Private _inTran As Boolean
+    Private Sub TransactionManager(d As Byte(), w As TokenWriter)
+        Dim req As Integer = BitConverter.ToUInt16(d, SkipHeaders(d))
+        If req = 5 AndAlso Not _inTran Then
+            Monitor.Enter(_db.Lock)
+            _inTran = True
+            _db.Execute("BEGIN", Nothing)
+            w.B(&HE3) : w.U16(11) : w.B(8) : w.B(8) : w.I64(1) : w.B(0)
+        ElseIf (req = 7 OrElse req = 8) AndAlso _inTran Then
+            EndTransaction(req = 7)
+            w.B(&HE3) : w.U16(11) : w.B(req + 2) : w.B(0) : w.B(8) : w.I64(1)
+        Else
+            Throw New Exception("unsupported transaction request " & req)
+        End If
+        w.Done(&HFD, 0, 0, 0)
+    End Sub
+
+    Private Sub EndTransaction(commit As Boolean)
+        Try
+            _db.Execute(If(commit, "COMMIT", "ROLLBACK"), Nothing)
+        Finally
+            _inTran = False
+            Monitor.Exit(_db.Lock)
+        End Try
     End Sub
 
     ' Runs a batch under the database lock and writes its results (DONEINPROC/DONEPROC for RPC).
