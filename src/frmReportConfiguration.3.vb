@@ -85,6 +85,7 @@ Partial Public Class frmReportConfiguration
         ' The case id comes from _CaseId at cmbCase's selected index, so that list must stay in
         ' step with the combo items. With no case selected the index is -1 and Item throws.
         Dim drCases As SqlClient.SqlDataReader = dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, sSql)
+        Try
         If drCases.Read Then
             bMoreData = True
             ' The insurer's name and address go into the patient fields, so the block formatted
@@ -115,21 +116,23 @@ Partial Public Class frmReportConfiguration
                     "where case_id = " & iCaseId.ToString()
             drCases = dbHelper.ExecuteReader(gDBConnection1, CommandType.Text, sSql)
             drCases.Read()
-            ' A case with no visits still returns one row, but its value is NULL and will not
-            ' convert to Date, so the case must have at least one visit.
-            firsttreatmentdate = drCases.Item("visit_date")
+            ' A case with no visits still returns one row, but its value is NULL, which becomes
+            ' the default Date and leaves the first treatment date blank.
+            firsttreatmentdate = dtNullToEmpty(drCases.Item("visit_date"))
 
             'do the replacements
             RtfFinalReport = RtfFinalReport.Replace("[%PracticeInfo%]", PracticeInfo)
             RtfFinalReport = RtfFinalReport.Replace("[%InsuranceInfo%]", PatientInfo)
             RtfFinalReport = RtfFinalReport.Replace("[%CaseInfo%]", casedes)
-            RtfFinalReport = RtfFinalReport.Replace("[%FirstTreatmentDate%]", firsttreatmentdate.ToString("MMMM dd, yyyy"))
+            RtfFinalReport = RtfFinalReport.Replace("[%FirstTreatmentDate%]", IIf(firsttreatmentdate = Nothing, "", firsttreatmentdate.ToString("MMMM dd, yyyy")))
             RtfFinalReport = RtfFinalReport.Replace("[%DoctorName%]", HeaderInfo.DoctorName)
             RtfFinalReport = RtfFinalReport.Replace("[%TodayDate%]", Today.ToString("MMMM dd, yyyy"))
         End If
         ' The reader variable was reused for the visits query, so this closes the second reader
         ' when a case row was found and the first one otherwise.
+        Finally
         drCases.Close()
+        End Try
 
 
         'if there is no data

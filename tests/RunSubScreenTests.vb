@@ -315,6 +315,10 @@ Public Class RunSubScreenTests
             Assert.Contains("Patient:" & vbTab & "Ms. Nora Ninethree \par Insured:" & vbTab & "Acme Insurance \par Date of loss:" & vbTab & #2/1/2031#.ToShortDateString & " \par Claim #:" & vbTab & "CLM-9300 \par Policy #:" & vbTab & "POL-9300", rtf)
             Assert.Contains("treating this patient since March 01, 2031.", rtf)
             File.Delete(Assert.Single(Directory.GetFiles(OutputDir, "0_0_INTENT_*")))
+            Exec("update visits set case_id = 9302 where case_id = 9300")     ' a case with no visit yet
+            Click(Field(Of Control)(frm, "pbGenerate1"))
+            Assert.Contains("treating this patient since .", ReportText("0_0_INTENT_*"))
+            File.Delete(Assert.Single(Directory.GetFiles(OutputDir, "0_0_INTENT_*")))
             Exec("update cases set insurance_id = NULL where case_id = 9300")
             Click(Field(Of Control)(frm, "pbGenerate1"))
             Assert.Contains("The report did not generate any data.  Please check that the case has an insurance company assigned to it.", Shown)
