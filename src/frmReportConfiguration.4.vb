@@ -57,7 +57,7 @@ Partial Public Class frmReportConfiguration
                 sSql = sSql & " and case_id = " & _CaseId(cmbCase.SelectedIndex).ToString
             End If
 
-            If gSOAPRangeNoPrintExamDates And (_rptId <> 21 And _rptId <> 22 And _rptId <> 23) Then
+            If gSOAPRangeNoPrintExamDates And (_rptId <> 21 And _rptId <> 22 And _rptId <> 23 And _rptId <> 24) Then
                 sSql &= " and b.visit_type = 'SOAP'"
             End If
 
@@ -82,7 +82,7 @@ Partial Public Class frmReportConfiguration
 
         Else
 
-            sSql = "select visit_date, visit_id, signed_date, a.patient_id from visits a, patient b, cases c where a.patient_id = b.patient_id and a.case_id = c.case_id  and visit_date between '" & ((dtpFromDate.Value).ToString("u")).Substring(0, 10) & "' and '" & ((dtpToDate.Value).ToString("u")).Substring(0, 10) & "' "
+            sSql = "select visit_date, visit_id, signed_date, 1, e.visit_type, e.visit_stage from visits a, patient b, cases c, visit_type e where a.patient_id = b.patient_id and a.case_id = c.case_id and a.visit_type_id = e.visit_type_id  and visit_date between '" & ((dtpFromDate.Value).ToString("u")).Substring(0, 10) & "' and '" & ((dtpToDate.Value).ToString("u")).Substring(0, 10) & "' "
 
             If cmbOffice.Text.Trim <> "" Then
                 sSql &= " and c.office_id = " & cmbOffice.SelectedValue.ToString
@@ -230,7 +230,9 @@ Partial Public Class frmReportConfiguration
 
         If _Origin = 1 Then
 
-            sSql = "select visit_date, visit_id from visits where patient_id = " & gnCurrentPatientId.ToString & _
+            sSql = "select visit_date, visit_id, a.patient_id, b.first_name, b.last_name, c.provider_id, signed_date, 1, e.visit_type, e.visit_stage " & _
+                "from visits a, patient b, cases c, visit_type e where a.patient_id = b.patient_id and a.case_id = c.case_id " & _
+                "and a.visit_type_id = e.visit_type_id and a.patient_id = " & gnCurrentPatientId.ToString & _
                 " and visit_date between '" & dtpFromDate.Value.ToString("u").Substring(0, 10) & "' and '" & _
                  dtpToDate.Value.ToString("u").Substring(0, 10) & "' " & _
                  " order by visit_date " & gSOAPOrderBy & ", visit_id "
