@@ -266,8 +266,8 @@ Partial Public Class frmReportConfiguration
         End If
         If nStart > 0 And nEnd > 0 Then
             ' nStart still holds the position found before the Remove. Because InStr is 1-based,
-            ' the placeholder goes in one character after the point where the removed block began.
-            NewFile = NewFile.Insert(nStart, "[%ReportBody%]")
+            ' the placeholder goes in at index nStart - 1, where the removed block began.
+            NewFile = NewFile.Insert(nStart - 1, "[%ReportBody%]")
         End If
 
         Return NewFile
@@ -410,6 +410,8 @@ Partial Public Class frmReportConfiguration
             ' Only entries still without a title open the title dialog, so titles kept from an
             ' earlier run are not asked for twice.
             If structTitle.Title = Nothing Then
+                title = Nothing
+                reportFile = Nothing
                 CheckCustomReportTitles(structTitle.RptId, title, reportFile)
                 structTitle.Title = title
                 structTitle.ReportFile = reportFile
@@ -441,6 +443,7 @@ Partial Public Class frmReportConfiguration
             frm = New frmReportTitles(rptId, 2, _rptName)
             frm.StartPosition = FormStartPosition.CenterScreen
             frm.ShowDialog()
+            frm.Dispose()
 
             If gTempString1 <> "" Then
                 rptName = gTempString1
