@@ -103,9 +103,12 @@ Partial Public Class frmReportConfiguration
 				If _rptId = 30 Or _rptId = 18 Then
 					Dim frmCompare As New frmCompareVisits(1)
 					AddHandler frmCompare.GenCompareExamReport, AddressOf GenCompareExamReport
+					Dim compareResult As Windows.Forms.DialogResult = frmCompare.ShowDialog
+					RemoveHandler frmCompare.GenCompareExamReport, AddressOf GenCompareExamReport
+					frmCompare.Dispose()
 					' Cancel stops the run. Otherwise _VisitId1 stands in for the current visit
 					' from here on.
-					If frmCompare.ShowDialog = Windows.Forms.DialogResult.Cancel Then
+					If compareResult = Windows.Forms.DialogResult.Cancel Then
 						Cursor = Cursors
 						Exit Sub
 					End If
@@ -142,6 +145,8 @@ Partial Public Class frmReportConfiguration
 					Dim reportView As New ReportViewer(reportType, c1Report, dateRangeString, String.Concat(toDate))
 					reportView.StartPosition = FormStartPosition.CenterScreen
 					reportView.ShowDialog()
+					reportView.Dispose()
+					Cursor = Cursors
 				ElseIf _rptId = 10001 Then
 					'Patient Status
 					Dim report As New SchedulerReports()
@@ -153,6 +158,8 @@ Partial Public Class frmReportConfiguration
 					Dim reportView As New ReportViewer(reportType, c1Report, dateRangeString, String.Concat(toDate))
 					reportView.StartPosition = FormStartPosition.CenterScreen
 					reportView.ShowDialog()
+					reportView.Dispose()
+					Cursor = Cursors
 				Else
 					CreateReport(False, htmlview, Nothing, False, "", "")
 					Cursor = Cursors
