@@ -113,6 +113,7 @@ Partial Public Class frmReportConfiguration
     Private Sub btnConfigure1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbConfigure1.Click
 
         Dim i As ListViewItem
+        _rptName = Nothing
         ' With several reports selected, the last one in the loop is used.
         For Each i In lvReportsDisplay.SelectedItems
             _rptName = i.SubItems.Item(4).Text
@@ -205,8 +206,9 @@ Partial Public Class frmReportConfiguration
         Catch ex As Exception
 
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
+            MessageBox(Me.Handle, "Unable to load the report list...!!", Me.Text, 16)
         Finally
-            drRep.Close()
+            If Not drRep Is Nothing Then drRep.Close()
             cmdRep.Dispose()
         End Try
 
@@ -276,8 +278,8 @@ Partial Public Class frmReportConfiguration
         rbLastVisit.Checked = True
         rbRange.Enabled = False
 
-        ' This requires loadValues to have added at least one report row.
-        lvReportsDisplay.Items(0).Selected = True
+        ' The first report row is selected when loadValues added at least one.
+        If lvReportsDisplay.Items.Count > 0 Then lvReportsDisplay.Items(0).Selected = True
         rbLastVisit.Focus()
     End Sub
 
@@ -486,7 +488,9 @@ Partial Public Class frmReportConfiguration
                     ' The date is the text before the first hyphen of "date - description", as
                     ' built in loadCombo. This holds only while the date text written there
                     ' contains no hyphen.
-                    strVisit = Format(CDate(cmbDates.Text.Substring(0, InStr(cmbDates.Text, "-") - 1).Trim), "yyyy/MM/dd")
+                    If InStr(cmbDates.Text, "-") > 0 Then
+                        strVisit = Format(CDate(cmbDates.Text.Substring(0, InStr(cmbDates.Text, "-") - 1).Trim), "yyyy/MM/dd")
+                    End If
                 End If
             End If
         End If
