@@ -15,6 +15,10 @@ Public Class frmReportExplorer
     ''' The top node carries the report name and no tag; sections are its children.
     ''' </summary>
     Private rootNode As TreeNode
+    ''' <summary>
+    ''' Set to False by SwapSection or SwapSubSection when a sequence number could not be written.
+    ''' </summary>
+    Private _swapOk As Boolean
 #End Region
 #Region "Form level methods and events"
     Public Sub New(ByVal psReportId As Integer, ByVal psReportName As String)
@@ -70,6 +74,7 @@ Public Class frmReportExplorer
             End While
         Catch excep As Exception
             Debug.WriteLine("Exception ..!!!! " & excep.Message)
+            MessageBox.Show(Me, "The report sections could not be loaded: " & excep.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' rdr and cmd are still Nothing if the command could not be created or executed.
             If Not rdr Is Nothing Then rdr.Close()
@@ -353,11 +358,16 @@ Public Class frmReportExplorer
         Dim parentNode As TreeNode = node.Parent
         Dim index As Integer = node.Index
         ' Only section and subsection nodes get their sequence numbers written; a text node is
-        ' moved in the tree alone. The tree move happens whatever the swap returned.
+        ' moved in the tree alone. The tree is not changed when a sequence number write fails.
+        _swapOk = True
         If TypeOf (node.Tag) Is ReportSection Then
             SwapSection(parentNode, index, increment)
         ElseIf TypeOf (node.Tag) Is ReportSubSection Then
             SwapSubSection(parentNode, index, increment)
+        End If
+        If Not _swapOk Then
+            MessageBox.Show(Me, "The new order could not be saved.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End If
         ' Remove then Insert at the old index plus increment lands the node next to its former
         ' neighbour. At index 2, Up inserts at 1 and the old node 1 shifts to 2; Down removes it,
@@ -385,9 +395,12 @@ Public Class frmReportExplorer
         End If
         Dim prevSeqNo As Integer = rptSectNext.SeqNo
         If Not rptSectNext.UpdateSeqNo(_rptId, nextSeqNo) Then
+            _swapOk = False
             Exit Sub
         End If
         If Not rptSect.UpdateSeqNo(_rptId, prevSeqNo) Then
+            rptSectNext.UpdateSeqNo(_rptId, prevSeqNo)
+            _swapOk = False
             Exit Sub
         End If
 
@@ -414,9 +427,12 @@ Public Class frmReportExplorer
         End If
         Dim prevSeqNo As Integer = rptSectNext.SeqNo
         If Not rptSectNext.UpdateSeqNo(_rptId, nextSeqNo) Then
+            _swapOk = False
             Exit Sub
         End If
         If Not rptSect.UpdateSeqNo(_rptId, prevSeqNo) Then
+            rptSectNext.UpdateSeqNo(_rptId, prevSeqNo)
+            _swapOk = False
             Exit Sub
         End If
 
