@@ -14,6 +14,8 @@ Public Class frmReportExplorer
     ''' already built".
     ''' </summary>
     Private isLoaded As Boolean
+    ' Set by SwapSection and SwapSubSection once both seq_no writes have succeeded.
+    Private _swapDone As Boolean
 
     Public Sub New(ByVal psReportId As Integer, ByVal psReportName As String)
 
@@ -75,8 +77,9 @@ Public Class frmReportExplorer
                 End Try
             End While
         Catch ex As Exception
-            ' A failed query leaves a tree holding only the root node.
+            ' A failed query leaves a tree holding only the root node, whose text shows the error.
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
+            rootNode.Text = _reportName & " - " & ex.Message
         Finally
             ' The reader is closed here because gDBConnection1 is shared; a connection without
             ' MARS accepts no other command while a reader is open.
@@ -397,7 +400,7 @@ Public Class frmReportExplorer
 
     ''' <summary>
     ''' increment is -1 for Up and +1 for Down. Only section and sub-section nodes get their stored
-    ''' seq_no swapped, but the node itself is always moved in the tree.
+    ''' seq_no swapped, and the node is moved in the tree only when that swap succeeds.
     ''' </summary>
     Private Sub HandleUpDown(ByVal increment As Integer)
         Dim tvNode As TreeNode
@@ -407,10 +410,14 @@ Public Class frmReportExplorer
         End If
         Dim parentNode As TreeNode = tvNode.Parent
         Dim index As Integer = tvNode.Index
+        _swapDone = False
         If TypeOf (tvNode.Tag) Is ReportSection Then
             SwapSection(parentNode, index, increment)
         ElseIf TypeOf (tvNode.Tag) Is ReportSubSection Then
             SwapSubSection(parentNode, index, increment)
+        End If
+        If Not _swapDone Then
+            Exit Sub
         End If
 
         ' After Remove the list is one shorter, so inserting at index + increment swaps the node
@@ -451,8 +458,10 @@ Public Class frmReportExplorer
             Exit Sub
         End If
         If newsub.UpdateSeqNo(_rptId, secondSeqNo) = False Then
+            secondSub.UpdateSeqNo(_rptId, secondSeqNo)
             Exit Sub
         End If
+        _swapDone = True
 
     End Sub
 
@@ -480,8 +489,10 @@ Public Class frmReportExplorer
             Exit Sub
         End If
         If newSect.UpdateSeqNo(_rptId, secondSeqNo) = False Then
+            secondSect.UpdateSeqNo(_rptId, secondSeqNo)
             Exit Sub
         End If
+        _swapDone = True
 
     End Sub
 
