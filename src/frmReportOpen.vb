@@ -38,9 +38,24 @@ Public Class frmReportOpen
             Exit Sub
         End If
 
+        Dim comboExists As Boolean = False
+        Dim nameExists As Boolean = False
+        Try
+            comboExists = getOpenName(cmbOpenWith.Text.Trim)
+            nameExists = getOpenName(txtName.Text.Trim)
+        Catch exp As Exception
+            main_module.MessageBox(Me.Handle, "Error in reading records ..!!", Me.Text, 64)
+            Exit Sub
+        End Try
+
         ' Takes the update path when the combo text names an existing row; an entry literally
         ' named New is updated here rather than inserted.
-        If getOpenName(cmbOpenWith.Text.Trim) And checkValues() Then
+        If comboExists And checkValues() Then
+            If nameExists AndAlso Not String.Equals(txtName.Text.Trim, cmbOpenWith.Text.Trim, StringComparison.OrdinalIgnoreCase) Then
+                Debug.WriteLine("Can not update the duplicate / null record..!!")
+                main_module.MessageBox(Me.Handle, "Can not update duplicate record ..!!", Me.Text, 64)
+                Exit Sub
+            End If
             Dim updateQuery As String
             updateQuery = "update report_open_table set " & _
                          "exe_location = @exe_location" & _
@@ -68,7 +83,7 @@ Public Class frmReportOpen
             End Try
         ElseIf cmbOpenWith.Text.Trim = "New" Then
             ' Insert the new record
-            If Not getOpenName(txtName.Text.Trim) And checkValues() Then
+            If Not nameExists And checkValues() Then
 
                 Dim insertQuery As String 'The query string
                 insertQuery = "Insert into report_open_table(open_with, exe_location)" & _
@@ -109,7 +124,14 @@ Public Class frmReportOpen
     Private Sub pbDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbDelete.Click
         ' Deleting also needs the name and path boxes filled, not just an existing name in the
         ' combo.
-        If getOpenName(cmbOpenWith.Text.Trim) And checkValues() Then
+        Dim comboExists As Boolean = False
+        Try
+            comboExists = getOpenName(cmbOpenWith.Text.Trim)
+        Catch exp As Exception
+            main_module.MessageBox(Me.Handle, "Error in reading records ..!!", Me.Text, 64)
+            Exit Sub
+        End Try
+        If comboExists And checkValues() Then
             Dim deleteQuery As String
             deleteQuery = "delete from report_open_table Where open_with = @open_with"
 
@@ -140,8 +162,8 @@ Public Class frmReportOpen
     End Sub
 
     ''' <summary>
-    ''' True when at least one row has this name. A query error is only logged and comes back as
-    ''' False, the same as no match.
+    ''' True when at least one row has this name. A query error is logged and passed on to the
+    ''' caller.
     ''' </summary>
     Private Function getOpenName(ByVal openName As String) As Boolean
         Dim selQuery As String = "select exe_location from report_open_table where open_with = @open_with"
@@ -157,6 +179,7 @@ Public Class frmReportOpen
             End While
         Catch exp As Exception
             Debug.WriteLine("getting open name => Exception ..!!!! " & exp.Message)
+            Throw
         Finally
             ' Closing the reader lets the next command use the shared connection, which allows one
             ' open reader at a time unless multiple active result sets are enabled.
