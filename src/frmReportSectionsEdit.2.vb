@@ -89,7 +89,7 @@ Public Class frmReportSectionsEdit
         Catch ex As Exception
             Debug.WriteLine("Exception ..!!!! " + ex.Message)
         Finally
-            reader.Close()
+            If reader IsNot Nothing Then reader.Close()
             cmd.Dispose()
         End Try
         ' calling enable disable funcion on form load
