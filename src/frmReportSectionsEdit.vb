@@ -110,8 +110,8 @@ Public Class frmReportSectionsEdit
                 Try
                     ' A failing read, such as a DBNull column, is caught below and leaves the
                     ' later fields of that row unset.
-                    txtReportName.Text = myReader("rpt_name")
-                    txtDescription.Text = myReader("sect_desc")
+                    txtReportName.Text = myReader("rpt_name").ToString()
+                    txtDescription.Text = myReader("sect_desc").ToString()
                     _printHeading = myReader("print_heading")
 
                     ' print_heading is stored as "Y" or "N"; any other value leaves the checkbox
@@ -129,8 +129,10 @@ Public Class frmReportSectionsEdit
 
         Catch ex As Exception
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
+            pbSave.Enabled = False
+            MessageBox(Me.Handle, "Error in loading the data ..!!", Me.Text, 64)
         Finally
-            myReader.Close()
+            If myReader IsNot Nothing Then myReader.Close()
             mycommandObj.Dispose()
         End Try
 
