@@ -31,6 +31,7 @@ Partial Public Class frmReportSectionsList
 			module_Renamed.Show()
         Catch ex As Exception
             Debug.WriteLine("Error occured showing form " & ex.Message)
+            MessageBox(Me.Handle, "Error occured showing form " & ex.Message, Me.Text, 64)
         End Try
 	End Sub
 	
@@ -48,6 +49,7 @@ Partial Public Class frmReportSectionsList
 			module_Renamed.Show()
 		Catch ex As Exception
             Debug.WriteLine("Error occured showing form " & ex.Message)
+            MessageBox(Me.Handle, "Error occured showing form " & ex.Message, Me.Text, 64)
         End Try
 	End Sub
 	
@@ -89,7 +91,7 @@ Partial Public Class frmReportSectionsList
 		Catch ex As Exception
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
 		Finally
-			mydtReader.Close()
+			If Not IsNothing(mydtReader) Then mydtReader.Close()
 			selectCmd.Dispose()
 		End Try
 	End Sub
@@ -104,7 +106,7 @@ Partial Public Class frmReportSectionsList
 			_sectId = CInt(lvItem.SubItems(3).Text)
 		Next lvItem
 		
-		If IsNothing(_sectDesc) Or IsNothing(_sectId) Then
+		If lvRepSections.SelectedItems.Count = 0 Then
 			isValid = False
 		Else
 			
@@ -172,8 +174,12 @@ Partial Public Class frmReportSectionsList
 		
 		' Swap the two sequence numbers. For example, if the selected section has seq 3 and the
 		' one above has seq 2, the selected section gets 2 and the other gets 3.
-		updateRecord(seqNo2, sectionId1)
-		updateRecord(seqNo1, sectionId2)
+		If Not updateRecord(seqNo2, sectionId1) Then
+            MessageBox(Me.Handle, "Error in updating the sequence ..!!", Me.Text, 64)
+		ElseIf Not updateRecord(seqNo1, sectionId2) Then
+			updateRecord(seqNo1, sectionId1)
+            MessageBox(Me.Handle, "Error in updating the sequence ..!!", Me.Text, 64)
+		End If
 		
 		' Reload so the list order and seq_no values match the database again.
 		loadValues(_rptId)
@@ -214,8 +220,12 @@ Partial Public Class frmReportSectionsList
 			sectionId2 = CInt(lvItem.SubItems(3).Text)
 		End If
 		
-		updateRecord(seqNo2, sectionId1)
-		updateRecord(seqNo1, sectionId2)
+		If Not updateRecord(seqNo2, sectionId1) Then
+            MessageBox(Me.Handle, "Error in updating the sequence ..!!", Me.Text, 64)
+		ElseIf Not updateRecord(seqNo1, sectionId2) Then
+			updateRecord(seqNo1, sectionId1)
+            MessageBox(Me.Handle, "Error in updating the sequence ..!!", Me.Text, 64)
+		End If
 		
 		loadValues(_rptId)
 		
