@@ -47,6 +47,7 @@ Partial Public Class frmReportSectionsList
             frmReportSectionsEdit.Show()
         Catch ex As Exception
             Debug.WriteLine("Error occured showing form " & ex.Message)
+            MessageBox(Me.Handle, "Error occured showing form " & ex.Message, Me.Text, 64)
         End Try
     End Sub
 
@@ -77,25 +78,29 @@ Partial Public Class frmReportSectionsList
             sqlCmd = New SqlCommand(sqlQry, gDBConnection1)
             dr = sqlCmd.ExecuteReader()
             While dr.Read
-                ' A row that fails here is logged, and the loop goes on to the next row.
+                ' A row that fails here is logged and removed, and the loop goes on to the next row.
+                lvItems = Nothing
                 Try
                     With Me.lvRepSections
                         lvItems = .Items.Add(dr("sect_desc"))
 
                         With lvItems.SubItems
                             .Add(dr("seq_no"))
-                            ' A print_heading other than Y or N adds no column here, so sect_id
-                            ' moves to column 2.
-                            If dr("print_heading") = "Y" Then
+                            ' A print_heading other than Y or N adds an empty column here, so sect_id
+                            ' stays in column 3.
+                            If dr("print_heading").ToString() = "Y" Then
                                 lvItems.SubItems.Add("Yes")
-                            ElseIf dr("print_heading") = "N" Then
+                            ElseIf dr("print_heading").ToString() = "N" Then
                                 lvItems.SubItems.Add("No")
+                            Else
+                                lvItems.SubItems.Add("")
                             End If
                             .Add(dr("sect_id"))
                         End With
                     End With
                 Catch ex As Exception
                     Debug.WriteLine("Error occured during value setting " & ex.Message)
+                    If Not lvItems Is Nothing Then Me.lvRepSections.Items.Remove(lvItems)
                 End Try
             End While
         Catch ex As Exception
@@ -109,6 +114,7 @@ Partial Public Class frmReportSectionsList
     Private Function assignValues() As Boolean
         assignValues = True
         Dim lvItems As ListViewItem
+        Me._sectDesc = Nothing
         ' MultiSelect is False, so this loop runs at most once.
         For Each lvItems In Me.lvRepSections.SelectedItems
             Me._sectDesc = lvItems.Text.Trim
@@ -181,11 +187,14 @@ Partial Public Class frmReportSectionsList
         newSecId = CInt(new_lvItems.SubItems(3).Text)
 
         'update the table 
-        updateRecord(newSeqNo, sectId)
+        Dim firstDone As Boolean = updateRecord(newSeqNo, sectId)
         ' The selected row takes the neighbour's seq_no and the neighbour takes the selected
         ' row's, for example 2 and 3 become 3 and 2. Each update is keyed by sect_id, so running
         ' them in either order changes the same two rows.
-        updateRecord(seqNo, newSecId)
+        If firstDone AndAlso Not updateRecord(seqNo, newSecId) Then
+            updateRecord(seqNo, sectId)
+            MessageBox(Me.Handle, "Could not move the record ..!!", Me.Text, 64)
+        End If
 
         ' Reloading re-sorts the rows by their new seq_no, so list positions again follow print
         ' order for the next move.
@@ -226,8 +235,11 @@ Partial Public Class frmReportSectionsList
         newSecId = CInt(new_lvItems.SubItems(3).Text)
 
         'update the table 
-        updateRecord(newSeqNo, sectId)
-        updateRecord(seqNo, newSecId)
+        Dim firstDone As Boolean = updateRecord(newSeqNo, sectId)
+        If firstDone AndAlso Not updateRecord(seqNo, newSecId) Then
+            updateRecord(seqNo, sectId)
+            MessageBox(Me.Handle, "Could not move the record ..!!", Me.Text, 64)
+        End If
 
         loadValues(_rptId)
     End Sub
