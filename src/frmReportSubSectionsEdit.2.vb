@@ -30,7 +30,7 @@ Public Class frmReportSubSectionsEdit
     Private Sub frmReportSubSectionsEdit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mainClass = New main_class
         ' Every text box is disabled first; only the sub-section name is enabled again after
-        ' loading, so report and section names stay read-only.
+        ' a successful load, so report and section names stay read-only.
         mainClass.Enable_Disable_TextBox(Me, False)
         mainClass = Nothing
         Dim strselect As String = "Select rm.rpt_name, rs.sect_desc, ss.sub_sect_desc, ss.print_heading"
@@ -50,11 +50,11 @@ Public Class frmReportSubSectionsEdit
             reader = cmd.ExecuteReader()
             ' With no matching row the fields stay empty; with several rows the last one wins.
             While reader.Read
-                ' A NULL column cannot be converted to String and throws here, so the remaining
+                ' A NULL sub-section name or print heading cannot be converted to String and throws here, so the remaining
                 ' fields of that row stay as they were; the loop still goes on to the next row.
                 Try
-                    txtReportName.Text = reader.Item("rpt_name")
-                    txtDescription.Text = reader.Item("sect_desc")
+                    txtReportName.Text = reader.Item("rpt_name").ToString
+                    txtDescription.Text = reader.Item("sect_desc").ToString
                     txtSubSecName.Text = reader.Item("sub_sect_desc")
                     Dim printHeading As String = reader.Item("print_heading")
                     ' Only "Y" or "N", after trimming padding, set the checkbox; any other value
@@ -70,8 +70,10 @@ Public Class frmReportSubSectionsEdit
             End While
         Catch ex As Exception
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
+            pbSave1.Enabled = False
+            Exit Sub
         Finally
-            reader.Close()
+            If reader IsNot Nothing Then reader.Close()
             cmd.Dispose()
         End Try
         txtSubSecName.Enabled = True
