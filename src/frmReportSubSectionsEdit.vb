@@ -54,9 +54,9 @@ Public Class frmReportSubSectionsEdit
                 ' A DBNull column cannot convert to String, so the fields after the failing one
                 ' stay unset for that row.
                 Try
-                    txtReportName.Text = sqlReader("rpt_name")
-                    txtDescription.Text = sqlReader("sect_desc")
-                    txtSubSecName.Text = sqlReader("sub_sect_desc")
+                    txtReportName.Text = sqlReader("rpt_name").ToString()
+                    txtDescription.Text = sqlReader("sect_desc").ToString()
+                    txtSubSecName.Text = sqlReader("sub_sect_desc").ToString()
                     printHeading = sqlReader("print_heading")
                     ' Any print_heading other than Y or N, after trimming, leaves the check box as
                     ' it was.
@@ -71,8 +71,10 @@ Public Class frmReportSubSectionsEdit
             Loop
         Catch exp As Exception
             Debug.WriteLine("Exception ..!!!! " & exp.Message)
+            pbSave1.Enabled = False
+            MessageBox(Me.Handle, "Error in loading the data ..!!", Me.Text, 64)
         Finally
-            sqlReader.Close()
+            If sqlReader IsNot Nothing Then sqlReader.Close()
             sqlCmd.Dispose()
         End Try
         ' This comes after the form-wide call at load so that the sub-section name ends up enabled
