@@ -86,6 +86,9 @@ Partial Public Class frmReportSubSectionsList
         ' The fields set here are copied from the selected row and passed to the text
         ' configuration window. If the print column holds neither Yes nor No, SubSectionStatus
         ' keeps its earlier value.
+        If lvSubRepSec.SelectedItems.Count = 0 Then
+            Return False
+        End If
         For Each listItem In lvSubRepSec.SelectedItems
             _subSectName = listItem.Text.Trim
             _labelId = CInt(listItem.SubItems(3).Text)
@@ -152,7 +155,9 @@ Partial Public Class frmReportSubSectionsList
         Catch exc As Exception
             Debug.WriteLine("Exception ..!!!! " & exc.Message)
         Finally
-            sqlReader.Close()
+            If sqlReader IsNot Nothing Then
+                sqlReader.Close()
+            End If
             sqlCmd.Dispose()
         End Try
     End Sub
@@ -218,8 +223,12 @@ Partial Public Class frmReportSubSectionsList
 
         ' Swap the two seq_no values. For example, if the selected row has seq 3 and id 12 and the
         ' row above has seq 2 and id 7, id 12 gets 2 and then id 7 gets 3.
-        updateRecord(newSeqNo, oldSubSecId)
-        updateRecord(oldSeqNo, newSubSecId)
+        If Not updateRecord(newSeqNo, oldSubSecId) Then
+            MessageBox(Me.Handle, "Can not move up ..!!", Me.Text, 64)
+        ElseIf Not updateRecord(oldSeqNo, newSubSecId) Then
+            updateRecord(oldSeqNo, oldSubSecId)
+            MessageBox(Me.Handle, "Can not move up ..!!", Me.Text, 64)
+        End If
 
         ' Reload so the rows are shown again in their new seq_no order.
         loadValues(_rptId, _sectId)
@@ -257,10 +266,14 @@ Partial Public Class frmReportSubSectionsList
         newSeqNo = CInt(listItem.SubItems(1).Text)    'seq no for the selected item 
         newSubSecId = CInt(listItem.SubItems(4).Text)
 
-        updateRecord(newSeqNo, oldSubSecId)
-        'oldSubSecId is continuiously getting primarykey and updated in the database 
-        updateRecord(oldSeqNo, newSubSecId)
-        'newSubsecId is continuiously getting the record primarykey and updated in the database
+        If Not updateRecord(newSeqNo, oldSubSecId) Then
+            'oldSubSecId is continuiously getting primarykey and updated in the database 
+            MessageBox(Me.Handle, "Can not move down ..!!", Me.Text, 64)
+        ElseIf Not updateRecord(oldSeqNo, newSubSecId) Then
+            'newSubsecId is continuiously getting the record primarykey and updated in the database
+            updateRecord(oldSeqNo, oldSubSecId)
+            MessageBox(Me.Handle, "Can not move down ..!!", Me.Text, 64)
+        End If
 
         loadValues(_rptId, _sectId)
     End Sub
