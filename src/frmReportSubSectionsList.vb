@@ -71,6 +71,7 @@ Partial Public Class frmReportSubSectionsList
 
     Private Function assignValues() As Boolean
         Dim b As Boolean = True
+        _subSectName = Nothing
         For Each i As ListViewItem In lvSubRepSec.SelectedItems
             _subSectName = i.Text.Trim()
             _labelId = i.SubItems(3).Text
@@ -109,11 +110,13 @@ Partial Public Class frmReportSubSectionsList
                         ' because other handlers read them by index 1 to 4.
                         objItem = .Items.Add(objDataReader("sub_sect_desc"))
                         objItem.SubItems.Add(objDataReader("seq_no"))
-                        ' Only Y and N add a sub-item here.
-                        If objDataReader("print_heading") = "Y" Then
+                        ' Y and N show as Yes and No; any other value adds an empty sub-item.
+                        If objDataReader("print_heading").ToString() = "Y" Then
                             objItem.SubItems.Add("Yes")
-                        ElseIf objDataReader("print_heading") = "N" Then
+                        ElseIf objDataReader("print_heading").ToString() = "N" Then
                             objItem.SubItems.Add("No")
+                        Else
+                            objItem.SubItems.Add("")
                         End If
                         objItem.SubItems.Add(objDataReader("label_id"))
                         objItem.SubItems.Add(objDataReader("sub_sect_id"))
@@ -129,7 +132,7 @@ Partial Public Class frmReportSubSectionsList
         Finally
             ' The reader must be closed before another command can run on the shared
             ' gDBConnection1, which stays open.
-            objDataReader.Close()
+            If objDataReader IsNot Nothing Then objDataReader.Close()
             objCmd.Dispose()
         End Try
     End Sub
@@ -190,8 +193,7 @@ Partial Public Class frmReportSubSectionsList
             ' The selected row takes the neighbour's seq_no first, then the neighbour takes the
             ' selected row's old value. Example: selected id 7 at seq 30 and id 4 above it at seq
             ' 20 end as id 7 at 20 and id 4 at 30.
-            updateRecord(seqNo2, subSecId)
-            updateRecord(seqNo, subSecId2)
+            If updateRecord(seqNo2, subSecId) AndAlso Not updateRecord(seqNo, subSecId2) Then updateRecord(seqNo, subSecId)
 
             ' Reloading re-reads the rows ordered by seq_no, so the list shows the swapped order.
             loadValues(_rptId, _sectId)
@@ -223,8 +225,7 @@ Partial Public Class frmReportSubSectionsList
             seqNo2 = i.SubItems(1).Text
             subSecId2 = i.SubItems(4).Text
 
-            updateRecord(seqNo2, subSecId)
-            updateRecord(seqNo, subSecId2)
+            If updateRecord(seqNo2, subSecId) AndAlso Not updateRecord(seqNo, subSecId2) Then updateRecord(seqNo, subSecId)
             loadValues(_rptId, _sectId)
         End If
     End Sub
@@ -246,6 +247,7 @@ Partial Public Class frmReportSubSectionsList
                 Return True
             Catch ex As Exception
                 Debug.WriteLine("Error in updating the value " + ex.Message)
+                MessageBox(Me.Handle, "Error in updating the value " + ex.Message, Me.Text, 64)
                 Return False
             End Try
         Finally
