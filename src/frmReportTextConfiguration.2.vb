@@ -77,10 +77,11 @@ Partial Public Class frmReportTextConfiguration
     Private Sub loadValues(ByVal label_id As Integer)
         Me.lvReportTextConfig.Items.Clear()
         Dim sql As String
-        ' This lists rows for every language, while getMaxId and the update both filter by
+        ' This lists rows for the current language only, as getMaxId and the update both filter by
         ' LanguageId.
         sql = "select * from report_custom_label " & _
-            "where label_id = " & label_id
+            "where label_id = " & label_id & _
+            " AND lang_id = " & LanguageId
 
         Dim command As SqlCommand
         Dim lvitem As ListViewItem
@@ -112,7 +113,9 @@ Partial Public Class frmReportTextConfiguration
         Catch ex As Exception
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
         Finally
-            reader.Close()
+            If Not reader Is Nothing Then
+                reader.Close()
+            End If
             command.Dispose()
         End Try
     End Sub
@@ -142,7 +145,9 @@ Partial Public Class frmReportTextConfiguration
         Catch ex As Exception
             Debug.WriteLine("Error in getting Max Id ..!!" & ex.Message)
         Finally
-            reader.Close()
+            If Not reader Is Nothing Then
+                reader.Close()
+            End If
             command.Dispose()
         End Try
     End Function
@@ -172,6 +177,10 @@ Partial Public Class frmReportTextConfiguration
             Exit Sub
         End If
         Dim maxId As Integer = getMaxId(Me._labelId)
+        If maxId = 0 Then
+            MessageBox(Me.Handle, "Error in inserting record ..!!", Me.Text, MB_ICONINFORMATION)
+            Exit Sub
+        End If
         Dim activeFlag As String = "N"
 
         Dim sql As String
@@ -192,13 +201,13 @@ Partial Public Class frmReportTextConfiguration
             command.Parameters.AddWithValue("@label_desc", Me.txtMessage.Text.Trim)
             command.ExecuteNonQuery()
             MessageBox(Me.Handle, "Values Saved Sucessfully..!!", Me.Text, MB_ICONINFORMATION)
+            Me.txtMessage.Text = ""
+            Me.cmbStatus.Text = ""
         Catch ex As Exception
             Debug.WriteLine("Error in inserting the record..!!" & ex.Message)
             MessageBox(Me.Handle, "Error in inserting record ..!!", Me.Text, MB_ICONINFORMATION)
             Exit Sub
         Finally
-            Me.txtMessage.Text = ""
-            Me.cmbStatus.Text = ""
             command.Dispose()
         End Try
         loadValues(Me._labelId)
@@ -245,15 +254,19 @@ Partial Public Class frmReportTextConfiguration
             ' This targets _custom_id, which only ShowText sets. It stays 0 until a row is
             ' clicked, and ids issued by getMaxId start at 1.
             sql = "update report_custom_label set " & _
-                "update_dt = '" & Date.Now & "'," & _
+                "update_dt = @update_dt," & _
                 "label_desc = @label_desc" & _
                 ", active = '" & activeFlag.Trim & "' Where label_id = " & Me._labelId & _
                 " AND custom_txt_id = " & _custom_id & _
                 " AND  lang_id = " & LanguageId
 
             command = New SqlCommand(sql, gDBConnection1)
+            command.Parameters.AddWithValue("@update_dt", Date.Now)
             command.Parameters.AddWithValue("@label_desc", Me.txtMessage.Text.Trim)
-            command.ExecuteNonQuery()
+            If command.ExecuteNonQuery() = 0 Then
+                MessageBox(Me.Handle, "Select a record from the list to update ..!!", Me.Text, MB_ICONINFORMATION)
+                Exit Sub
+            End If
             MessageBox(Me.Handle, "Values Updated Sucessfully..!!", Me.Text, MB_ICONINFORMATION)
         Catch ex As Exception
             Debug.WriteLine("Error in updating the record..!!" & ex.Message)
