@@ -135,8 +135,8 @@ Public Class frmReportTextConfiguration
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
             Exit Sub
         Finally
-            drSql.Close()
-            cmdSql.Dispose()
+            If Not drSql Is Nothing Then drSql.Close()
+            If Not cmdSql Is Nothing Then cmdSql.Dispose()
         End Try
     End Sub
 
@@ -166,8 +166,8 @@ Public Class frmReportTextConfiguration
         Catch ex As Exception
             Debug.WriteLine("Error in getting Max Id ..!!" & ex.Message)
         Finally
-            lsdataReader.Close()
-            lstrSQL.Dispose()
+            If Not lsdataReader Is Nothing Then lsdataReader.Close()
+            If Not lstrSQL Is Nothing Then lstrSQL.Dispose()
         End Try
         Return maxId
 
@@ -187,14 +187,18 @@ Public Class frmReportTextConfiguration
             _custom_id = CInt(lvItem.Text)
             lblCustomId.Text = lvItem.Text
             txtMessage.Text = lvItem.SubItems(1).Text.Trim
-            cmbStatus.Text = lvItem.SubItems(2).Text.Trim
+            If lvItem.SubItems.Count > 2 Then
+                cmbStatus.Text = lvItem.SubItems(2).Text.Trim
+            Else
+                cmbStatus.Text = ""
+            End If
         Next
     End Sub
 
     ''' <summary>
-    ''' Adds a new row with label_code 'Ref' and the next id from getMaxId. The Finally block clears
-    ''' the editor and status even when the insert fails. The list is reloaded only on success,
-    ''' because Exit Sub in Catch skips loadValues.
+    ''' Adds a new row with label_code 'Ref' and the next id from getMaxId. The editor and status
+    ''' are cleared and the list is reloaded only on success, because Exit Sub in Catch skips
+    ''' loadValues.
     ''' </summary>
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
         If checkData() = False Then Exit Sub
@@ -202,6 +206,10 @@ Public Class frmReportTextConfiguration
         Dim strSQL As String
         Dim dbCmdOracle As SqlCommand
         lblId = getMaxId(_labelId)
+        If lblId = 0 Then
+            MessageBox(Me.Handle, "Error in inserting record ..!!", Me.Text, vbInformation)
+            Exit Sub
+        End If
         strStatus = "N"
         ' Any status other than "Active" is stored as 'N'.
         If cmbStatus.Text = "Active" Then strStatus = "Y"
@@ -213,13 +221,13 @@ Public Class frmReportTextConfiguration
             dbCmdOracle.Parameters.AddWithValue("@label_desc", txtMessage.Text.Trim)
             dbCmdOracle.ExecuteNonQuery()
             MessageBox(Me.Handle, "Values Saved Sucessfully..!!", Me.Text, vbInformation)
+            txtMessage.Text = ""
+            cmbStatus.Text = ""
         Catch ex As Exception
             Debug.WriteLine("Error in inserting the record..!!" & ex.Message)
             MessageBox(Me.Handle, "Error in inserting record ..!!", Me.Text, vbInformation)
             Exit Sub
         Finally
-            txtMessage.Text = ""
-            cmbStatus.Text = ""
             dbCmdOracle.Dispose()
         End Try
         loadValues(_labelId)
@@ -274,7 +282,10 @@ Public Class frmReportTextConfiguration
                     " AND  lang_id = " & LanguageId
             dbCmdOracle = New SqlCommand(strSQL, gDBConnection1)
             dbCmdOracle.Parameters.AddWithValue("@label_desc", txtMessage.Text.Trim)
-            dbCmdOracle.ExecuteNonQuery()
+            If dbCmdOracle.ExecuteNonQuery() = 0 Then
+                MessageBox(Me.Handle, "Select a record of the current language to update ..!!", Me.Text, vbInformation)
+                Exit Sub
+            End If
             MessageBox(Me.Handle, "Values Updated Sucessfully..!!", Me.Text, vbInformation)
         Catch ex As Exception
             Debug.WriteLine("Error in updating the record..!!" & ex.Message)
