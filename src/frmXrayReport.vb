@@ -118,9 +118,12 @@ Public Class frmXrayReport
     End Sub
 
     Private Sub Log()
-        ' Names the first selected row. Load and rbSelection select row 0, so Latest and All log
+        ' Names the first selected row, if any. Load and rbSelection select row 0, so Latest and All log
         ' the newest visit.
-        Dim logTarget As String = lvVisits.Items(lvVisits.SelectedIndices(0)).SubItems(2).Text.ToString + " - " + lvVisits.Items(lvVisits.SelectedIndices(0)).SubItems(1).Text.ToString
+        Dim logTarget As String = ""
+        If lvVisits.SelectedIndices.Count > 0 Then
+            logTarget = lvVisits.Items(lvVisits.SelectedIndices(0)).SubItems(2).Text.ToString + " - " + lvVisits.Items(lvVisits.SelectedIndices(0)).SubItems(1).Text.ToString
+        End If
         swglobals.AuditInsert(Me.ZScreenId, gnCurrentPatientId, 0, 0, _
                          "Create X-Ray Report - " + logTarget, "", "patient", "Create Report", "C")
     End Sub
