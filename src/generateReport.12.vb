@@ -216,8 +216,12 @@ Partial Public Class generateReport
         End If
         If detailgoalstext <> "" Then
 
-            ' This appends "\par\par " even when no other section exists.
-            result = result + "\par\par " & detailgoalstext
+            ' "\par\par " is added only when another section comes before it.
+            If result = "" Then
+                result = detailgoalstext
+            Else
+                result = result + "\par\par " & detailgoalstext
+            End If
 
 
         End If
@@ -263,7 +267,7 @@ Partial Public Class generateReport
         dr.Close()
 
         ' check the current count
-        If newFreq <> "" Then
+        If newFreq <> "" AndAlso newFreq.Trim <> "0" Then
 
             sqlstring = "select count(*) from visits a, soap2 b "
             ' Format "u" cut to 10 characters gives yyyy-MM-dd. This compares only the date part
