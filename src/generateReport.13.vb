@@ -69,7 +69,7 @@ Public Class generateReport
             HashTbl.Clear()
 
             While bindR.Read()
-                If (HashTbl.ContainsKey(bindR("bind"))) Then
+                If (HashTbl.ContainsKey(bindR("bind").ToString.Trim.Substring(2, bindR("bind").ToString.Trim.Length - 4))) Then
                     Debug.WriteLine("Already available ..!! " + bindR("bind"))
                 Else
                     'The bind is stored as <%table.column%>, the key is kept without the delimiters
@@ -208,11 +208,11 @@ Public Class generateReport
 
             Else
                 SelectString = _
-                    "select x.description " & _
-                    "from patient_complaints a, patient_complaints_detail b, image_option_types b "
+                    "select c.description " & _
+                    "from patient_complaints a, patient_complaints_detail b, image_option_types c "
                 SelectString = SelectString + _
-                    " where a.visit_id = " & visitId + _
-                        " and a.complaint_id = b.complaint_id = b.option_type_id = c.option_type_id and c.option_type = '" + columnName + "'"
+                    " where a.visit_id = " & visitId & _
+                        " and a.complaint_id = b.complaint_id and b.option_type_id = c.option_type_id and c.option_type = '" + columnName + "'"
             End If
 
         ElseIf tableName = "subluxation" Then
@@ -388,9 +388,9 @@ Public Class generateReport
                             If columnName = "treatment_list" Or columnName = "treatment_sentence" Then
 
                                 'description, freq count, freq, freq time, freq duration, freq duration span
-                                retVal = FormatSelectedTreatment(sNullToEmpty(CType(patMedReader.GetValue(0), String)), sNullToEmpty(CType(patMedReader.GetValue(1), String)), _
-                                    sNullToEmpty(CType(patMedReader.GetValue(2), String)), sNullToEmpty(CType(patMedReader.GetValue(3), String)), _
-                                    sNullToEmpty(CType(patMedReader.GetValue(4), String)), sNullToEmpty(CType(patMedReader.GetValue(5), String)))
+                                retVal = FormatSelectedTreatment(sNullToEmpty(CType(patMedReader.GetValue(0), String)), sNullToEmpty(patMedReader.GetValue(1)), _
+                                    sNullToEmpty(patMedReader.GetValue(2)), sNullToEmpty(patMedReader.GetValue(3)), _
+                                    sNullToEmpty(patMedReader.GetValue(4)), sNullToEmpty(patMedReader.GetValue(5)))
                                 If PrintTreatmentPurpose Then
                                     If sNullToEmpty(patMedReader.GetValue(6)) <> "" Then        'treatment purpose
                                         retVal = retVal & " (" & sNullToEmpty(CType(patMedReader.GetValue(6), String)) & ")"
@@ -588,7 +588,7 @@ Public Class generateReport
                                             ' before the area, e.g. "on the left knee";
                                             ' PartialSent stops that location being added again
                                             ' below.
-                                            intTempVar = intNullToEmpty(patMedReader.GetInt32(4))              'treatment area category
+                                            intTempVar = intNullToEmpty(patMedReader.GetValue(4))              'treatment area category
                                             If intTempVar.ToString = "1" Then
                                                 DocFamName = DocFamName & " at " & sNullToEmpty(patMedReader.GetValue(1))
                                             Else
@@ -652,7 +652,7 @@ Public Class generateReport
         Catch ex As Exception
             Debug.WriteLine("resturnResult => Exception ..!!!! " + ex.Message)
         Finally
-            patMedReader.Close()
+            If Not IsNothing(patMedReader) Then patMedReader.Close()
             patMedTempCmd.Dispose()
         End Try
 
@@ -793,9 +793,11 @@ Public Class generateReport
                     End If
 
                     ' The prior table is filled by the same loader.
+                    Dim currentComplaints As ArrayList = PatientComplaints
                     If loadHashTable(patientId, priorVisitId, _hashTablePrior) Then
                         Debug.WriteLine("Successfully loaded values to hashTable..!!!! ")
                     End If
+                    PatientComplaints = currentComplaints
 
                 End If
             Catch ex As Exception
@@ -833,9 +835,11 @@ Public Class generateReport
                 If HeaderInfo.PatientDOB <> "" Then
                     Dim index As Integer = HeaderInfo.PatientDOB.LastIndexOf("/")
                     ' Keeps the text through four characters past the last '/', e.g. "3/14/1962
-                    ' 12:00:00 AM" becomes "3/14/1962". It expects a '/' followed by a four-digit
-                    ' year.
-                    HeaderInfo.PatientDOB = HeaderInfo.PatientDOB.Substring(0, index + 5)
+                    ' 12:00:00 AM" becomes "3/14/1962". The cut is made only when a '/' exists and
+                    ' four characters follow it.
+                    If index >= 0 And index + 5 <= HeaderInfo.PatientDOB.Length Then
+                        HeaderInfo.PatientDOB = HeaderInfo.PatientDOB.Substring(0, index + 5)
+                    End If
                 End If
 
                 HeaderInfo.PracticeName = getHeader("offices.name")
@@ -2999,7 +3003,7 @@ Public Class generateReport
         Dim sbCmd As SqlCommand
         Dim ReportBody As String = ""
         Dim SaveSql As String
-        getReport(RptId, "", gnCurrentPatientId, VisitId, ReportHeader, sb, RptOptions, SectId, SubSectId)
+        getReport(RptId, "", PatientId, VisitId, ReportHeader, sb, RptOptions, SectId, SubSectId)
         ReportBody = sb.ToString()
 
         SaveSql = "if exists(select 1 from visit_output where visit_id = " + VisitId.ToString() + ") begin update visit_output set row_version = row_version + 1, update_dt = getdate(), "
@@ -3010,17 +3014,17 @@ Public Class generateReport
             If ReportBody.LastIndexOf("\par") > 0 Then
                 ReportBody = ReportBody.Remove(0, ReportBody.LastIndexOf("\par") + 4)
             End If
-            If SectId = 1 Then
-                SaveSql = SaveSql + " subjective_text = '"
-            ElseIf SectId = 2 Then
-                SaveSql = SaveSql + " objective_text = '"
-            ElseIf SectId = 3 Then
-                SaveSql = SaveSql + " assessment_text = '"
-            ElseIf SectId = 4 Then
-                SaveSql = SaveSql + " plan_text = '"
-            ElseIf SectId = 5 Then
-                SaveSql = SaveSql + " today_treatment_text = '"
-            End If
+        End If
+        If SectId = 1 Then
+            SaveSql = SaveSql + " subjective_text = '"
+        ElseIf SectId = 2 Then
+            SaveSql = SaveSql + " objective_text = '"
+        ElseIf SectId = 3 Then
+            SaveSql = SaveSql + " assessment_text = '"
+        ElseIf SectId = 4 Then
+            SaveSql = SaveSql + " plan_text = '"
+        ElseIf SectId = 5 Then
+            SaveSql = SaveSql + " today_treatment_text = '"
         End If
         SaveSql = SaveSql + FixQuotesForSql(ReportBody) + "' where visit_id = " + VisitId.ToString() + " end else begin "
         SaveSql = SaveSql + "insert into visit_output (visit_id, patient_id, subjective_text, objective_text, assessment_text, plan_text, today_treatment_text, row_version, create_dt) values ("
