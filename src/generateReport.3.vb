@@ -413,10 +413,10 @@ Partial Public Class generateReport
                 HeaderInfo.PatientCityStateZip = getHeader("patient.city") & ", " & getHeader("patient.state") & " " & getHeader("patient.zip")
                 HeaderInfo.PatientPhone = getHeader("patient.phone_1")
                 HeaderInfo.PatientDOB = getHeader("patient.date_of_birth")
-                If HeaderInfo.PatientDOB <> "" Then
+                If HeaderInfo.PatientDOB Like "*/####*" Then
                     ' Cuts at the last "/" plus four year digits, dropping any time part:
-                    ' "03/15/1970 12:00:00 AM" keeps its first 10 characters, "03/15/1970". A
-                    ' value shorter than that cut throws.
+                    ' "03/15/1970 12:00:00 AM" keeps its first 10 characters, "03/15/1970". Text
+                    ' without a "/" and four digits is kept as it is.
                     HeaderInfo.PatientDOB = HeaderInfo.PatientDOB.Substring(0, HeaderInfo.PatientDOB.LastIndexOf("/") + 5)
                 End If
                 If PrintSSNInHeader Then
@@ -424,7 +424,7 @@ Partial Public Class generateReport
                 End If
                 If PrintAccidentDateInHeader Then
                     HeaderInfo.PatientAccidentDt = getHeader("cases.accident_dt")
-                    If HeaderInfo.PatientAccidentDt <> "" Then
+                    If HeaderInfo.PatientAccidentDt Like "*/####*" Then
                         HeaderInfo.PatientAccidentDt = HeaderInfo.PatientAccidentDt.Substring(0, HeaderInfo.PatientAccidentDt.LastIndexOf("/") + 5)
                     End If
                 End If
@@ -460,9 +460,9 @@ Partial Public Class generateReport
                 HeaderInfo.PrintEmployer = getHeader("cases.print_employer_in_header")
                 HeaderInfo.PatientEmployer = getHeader("cases.employer_name")
 
-                If getHeader("HeaderInfo.VisitDate") <> "" Then
+                If HeaderInfo.VisitDate Like "*/####*" Then
                     HeaderInfo.VisitDate = HeaderInfo.VisitDate.Substring(0, HeaderInfo.VisitDate.LastIndexOf("/") + 5)
-                    _hashTable.Add("visits.visit_date", HeaderInfo.VisitDate)
+                    _hashTable.Item("visits.visit_date") = HeaderInfo.VisitDate
                 End If
 
                 If (HeaderInfo.PrintUsingCustomTemplate = True And (_rptId = 99 Or _rptId = 25 Or _rptId = 8 Or _rptId = 12 Or _rptId = 13)) Then
@@ -815,7 +815,9 @@ Partial Public Class generateReport
                                 End If
 
                                 If Not openBracketPos = 0 Then
+                                    Dim entryValue As Object = _entry.Value
                                     Do
+                                        _entry.Value = entryValue
                                         str = ""
 
                                         print_sentence = False
@@ -827,11 +829,13 @@ Partial Public Class generateReport
                                         If (_entry.Value <> "" And Not customTxt.Substring(openBracketPos - 3, 1) = "@" Or (reportId = 30 Or reportId = 18) And customTxt.Substring(openBracketPos - 3, 1) = "@" And IsPriorValuePresent(_entry.Key)) And customTxt <> "" Then
                                             flagMatchFound = False
                                             ' For these two values the first tab at or after the
-                                            ' placeholder is removed. If no tab follows, Remove
-                                            ' gets -1 and throws, and the report ends through the
-                                            ' outer catch.
+                                            ' placeholder is removed. If no tab follows, nothing
+                                            ' is removed.
                                             If _entry.Value = "Moderately Decreased" Or _entry.Value = "Moderately Increased" Then
-                                                customTxt = customTxt.Remove(customTxt.IndexOfAny(vbTab, openBracketPos), 1)
+                                                Dim tabPos As Integer = customTxt.IndexOfAny(vbTab, openBracketPos)
+                                                If tabPos >= 0 Then
+                                                    customTxt = customTxt.Remove(tabPos, 1)
+                                                End If
 
                                             End If
 
@@ -1057,8 +1061,9 @@ Partial Public Class generateReport
 
                         'ADDED ch and sh value into saveDetails
                         If Not saveDetails(head, subHead, customTxt, RptOptions, RtfReportBody, sNullToEmpty(objReader.Item("form_as_paragraph"))) Then
-                            ' Leaving by GoTo still runs the Finally block. update is not changed
-                            ' here, so the call returns True.
+                            ' Leaving by GoTo still runs the Finally block. update is set to
+                            ' False here, so the call returns False.
+                            update = False
                             Debug.WriteLine("Error in adding details record ..!!") : GoTo ExitPoint
                         End If
 
