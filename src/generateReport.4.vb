@@ -26,7 +26,7 @@ Partial Public Class generateReport
             returnVal = 0
             Debug.WriteLine("Exception ..!!!! " + ex.Message)
         Finally
-            sqlDataReader.Close()
+            If sqlDataReader IsNot Nothing Then sqlDataReader.Close()
             sqlCommand.Dispose()
         End Try
 
@@ -491,7 +491,7 @@ Partial Public Class generateReport
                 Return reportText
             End If
 
-            newColText = reportText.Substring(startPos + 5, endPos - (startPos + 5))
+            newColText = reportText.Substring(startPos + 5, endPos - (startPos + 6))
             fieldLen = newColText.Length
 
             ' The heading is the first "<%" placeholder; the first "<@%" is used only when no "<%"
@@ -580,7 +580,7 @@ Partial Public Class generateReport
                 reportText = reportText.Remove(startPos - 1, fieldLen + 12)
                 reportText = reportText.Insert(startPos - 1, newColText)
             Else
-                reportText = reportText.Remove(startPos - 1, fieldLen + 11)
+                reportText = reportText.Remove(startPos - 1, fieldLen + 12)
                 reportText = reportText.Insert(startPos - 1, "<%NoColumnItemsFound%>")
             End If
 
