@@ -214,7 +214,7 @@ Partial Public Class generateReport
         ' VB treats Nothing as "" in string comparison, so both tests reject only empty or missing
         ' values.
         If (Value <> Nothing) And (Value <> "") Then
-            strValue = ReportText.Substring(0, Pos - 3) & ReportText.Substring(Key.Length + 4, ReportText.Length - (Key.Length + 4))
+            strValue = ReportText.Substring(0, Pos - 3) & ReportText.Substring(Pos - 3 + Key.Length + 4, ReportText.Length - (Pos - 3 + Key.Length + 4))
         Else
             strValue = ReportText.Remove(Pos, 3)
         End If
@@ -718,8 +718,8 @@ Partial Public Class generateReport
             ' with none the method returns "".
             Debug.WriteLine("GetRandomCustomText => Exception ..!!!! " & e.ToString)
         Finally
-            dr.Close()
-            Cmd.Dispose()
+            If dr IsNot Nothing Then dr.Close()
+            If Cmd IsNot Nothing Then Cmd.Dispose()
         End Try
 
 
@@ -775,8 +775,8 @@ Partial Public Class generateReport
         Catch e
             Debug.WriteLine("GetRandomCustomText => Exception ..!!!! " & e.Message)
         Finally
-            dr.Close()
-            Cmd.Dispose()
+            If dr IsNot Nothing Then dr.Close()
+            If Cmd IsNot Nothing Then Cmd.Dispose()
         End Try
 
     End Function
