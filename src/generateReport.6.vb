@@ -149,6 +149,8 @@ Partial Public Class generateReport
                 ' "week" this gives "Treatment once every 2 days for 15 minutes/duration of 3
                 ' weeks".
                 result &= " once every " & Count & " " & sFrequencySpan & "s"
+            ElseIf sFrequencySpan <> "" Then
+                result &= " every " & sFrequencySpan
             Else
                 ' These phrases already read as a frequency, so they are added without "per".
                 If Freq = "on a PRN basis" Or Freq = "as needed" Then
@@ -334,7 +336,7 @@ Partial Public Class generateReport
                     ' Only the ICD code from the first complaint whose text has both markers
                     ' is kept; later codes are dropped.
                     If complaintIcdCode = "" Then
-                        complaintIcdCode = customText.Substring(startMarkerIndex + 14, endMarkerIndex - 19)
+                        complaintIcdCode = customText.Substring(startMarkerIndex + 14, endMarkerIndex - startMarkerIndex - 15)
                     End If
                     ' Everything up to and past the end marker is stripped, so the marker
                     ' block never reaches the report text.
