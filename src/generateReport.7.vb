@@ -206,6 +206,7 @@ Partial Public Class generateReport
             ' With one description there is no comma, so the "and" join is applied only when more
             ' than one row was read.
             If cnt > 1 Then complaints = ReplaceLastCommaWithAnd(complaints)
+            GetComplaints = complaints
         Catch ex As Exception
             ' Errors are only written to debug output and are not passed on to the caller.
             Debug.WriteLine("GetComplaintHeader => Exception ..!!!! " & ex.Message)
