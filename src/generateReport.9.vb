@@ -81,6 +81,7 @@ Partial Public Class generateReport
             End While
             dtr.Close()
         Catch ex As Exception
+            If dtr IsNot Nothing Then dtr.Close()
             MessageBox.Show(ex.ToString)
         End Try
 
@@ -226,6 +227,7 @@ Partial Public Class generateReport
             End While
             dtr.Close()
         Catch ex As Exception
+            If dtr IsNot Nothing Then dtr.Close()
             MessageBox.Show(ex.ToString)
         End Try
 
@@ -307,6 +309,7 @@ Partial Public Class generateReport
             End While
             dtr.Close()
         Catch ex As Exception
+            If dtr IsNot Nothing Then dtr.Close()
             MessageBox.Show(ex.ToString)
         End Try
 
@@ -344,7 +347,7 @@ Partial Public Class generateReport
         Catch ex As Exception
 
         Finally
-            dtr.Close()
+            If dtr IsNot Nothing Then dtr.Close()
         End Try
     End Sub
 
@@ -422,7 +425,7 @@ Partial Public Class generateReport
             End While
         Catch ex As Exception
         Finally
-            dtr.Close()
+            If dtr IsNot Nothing Then dtr.Close()
         End Try
         Return ret
 
@@ -534,7 +537,7 @@ Partial Public Class generateReport
             dtr.Close()
         Catch ex As Exception
         Finally
-            dtr.Close()
+            If dtr IsNot Nothing Then dtr.Close()
         End Try
 
         If logNotes <> "" Then
