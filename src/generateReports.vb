@@ -159,14 +159,15 @@ Partial Public Class generateReport
                     Debug.WriteLine("Binds =>  " & _key & " " & Now.ToLongTimeString)
                 End With
             Loop
+            bReturn = True
         Catch ex As Exception
             Debug.WriteLine("loadHashTable => Exception ..!!!! " & ex.Message)
             MessageBox.Show(ex.ToString)
             MessageBox.Show(_key)
-            MessageBox.Show(_rdr("bind"))
+            If _rdr IsNot Nothing Then MessageBox.Show(_rdr("bind"))
         Finally
-            _rdr.Close()
-            _sqlCmd.Dispose()
+            If _rdr IsNot Nothing Then _rdr.Close()
+            If _sqlCmd IsNot Nothing Then _sqlCmd.Dispose()
         End Try
 
         ' Changed findings are added after the binds are loaded, and never for misc notes.
