@@ -6,8 +6,8 @@ Imports melralin.solutions.globals
 Public Class SQLClient
 
     ''' <summary>
-    ''' Each call replaces gDBConnection1 with a new connection. A failure is only written to debug
-    ''' output, and the caller is not told.
+    ''' Each call replaces gDBConnection1 with a new connection. A failure is written to debug
+    ''' output and then raised to the caller.
     ''' </summary>
     Public Sub getConnected()
         Dim sServerInfo As String
@@ -23,6 +23,7 @@ Public Class SQLClient
             End If
         Catch er As Exception
             System.Diagnostics.Debug.WriteLine("Could not establish connection ..!! " & er.Message)
+            Throw
         End Try
     End Sub
 
