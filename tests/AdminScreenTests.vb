@@ -1,11 +1,11 @@
 
 ''' <summary>
-''' Jobs 11 and 17 to 20 (issue 9): prior reports, report administration, the report opener, the
+''' Prior reports, report administration, the report opener, the
 ''' report list with its editor and titles, and comments on a sent report.
 ''' </summary>
 Public Class AdminScreenTests
 
-    ' Patient 9500 (job 11 through the Run screen), 9501 (Mark / Unmark / Delete), 9502 (comments);
+    ' Patient 9500 (prior reports through the Run screen), 9501 (Mark / Unmark / Delete), 9502 (comments);
     ' report 95 (frmReport lists only ids below 100) with title 9500; opener entries viewer9500 and viewer9502.
     Private Shared ReadOnly Output As String = swglobals.gApplicationDirectory & "output\"
 
@@ -27,7 +27,7 @@ Public Class AdminScreenTests
         Application.DoEvents()
     End Sub
 
-    ' Job 11: the Run screen's View Prior Report lists the patient's report; Mark stores it as sent,
+    ' The Run screen's View Prior Report lists the patient's report; Mark stores it as sent,
     ' and View writes the stored copy, a name outside ASCII included, back to its file.
     <Fact>
     Public Sub PriorReportMarkedAsSentIsRestoredByView()
@@ -109,7 +109,7 @@ Public Class AdminScreenTests
         File.Delete(Output & sameSecond)
     End Sub
 
-    ' Job 17: File > Report Administration shows report_admin; Save writes it and the chosen logo,
+    ' File > Report Administration shows report_admin; Save writes it and the chosen logo,
     ' and the screen opened again shows what was saved.
     <Fact>
     Public Sub ReportAdministrationSavesSettingsAndLogo()
@@ -168,7 +168,7 @@ Public Class AdminScreenTests
         Assert.Equal(footer, Scalar("select footer_text from report_admin"))
     End Sub
 
-    ' Job 18: File > Report Opener adds a program, updates the entry picked and deletes it.
+    ' File > Report Opener adds a program, updates the entry picked and deletes it.
     <Fact>
     Public Sub ReportOpenerAddsUpdatesAndDeletesAProgram()
         Dim mdi = Start()
@@ -215,7 +215,7 @@ Public Class AdminScreenTests
         frm.Close()
     End Sub
 
-    ' Job 19: frmReport, opened by its caller, lists report_master; Edit saves the report through
+    ' frmReport, opened by its caller, lists report_master; Edit saves the report through
     ' frmReportEdit and the list reloads; Titles adds (key from GetKey), edits and deletes titles.
     <Fact>
     Public Sub ReportListEditsTheReportAndItsTitles()
@@ -284,7 +284,7 @@ Public Class AdminScreenTests
         Assert.Equal("SOAP Note", Scalar("select screen_name from report_master where rpt_id = 12"))
     End Sub
 
-    ' Job 20: EditComments, opened by its caller for a sent report, saves its comments and raises
+    ' EditComments, opened by its caller for a sent report, saves its comments and raises
     ' Populate when it closes.
     <Fact>
     Public Sub EditCommentsSavesTheSentReportsComments()

@@ -1,4 +1,4 @@
-''' <summary>Jobs 12 to 16: the screens that define a report's sections, sub-sections and texts.</summary>
+''' <summary>The screens that define a report's sections, sub-sections and texts.</summary>
 Public Class DefinitionScreenTests
     Implements IDisposable
 

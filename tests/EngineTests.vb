@@ -1,7 +1,7 @@
 
 ''' <summary>
-''' The report engine (issue 6): getReport fills a report's sections from the visit's data, and
-''' job 21, SaveReportPart, keeps one section of a visit's report in visit_output.
+''' The report engine: getReport fills a report's sections from the visit's data, and
+''' SaveReportPart keeps one section of a visit's report in visit_output.
 ''' </summary>
 Public Class EngineTests
 

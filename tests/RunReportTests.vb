@@ -1,6 +1,6 @@
 
 ''' <summary>
-''' Jobs 2, 3, 9 and 10 (issue 7): running reports from the Run screen, frmReportConfiguration,
+''' Running reports from the Run screen, frmReportConfiguration,
 ''' as the menu or a caller opens it.
 ''' </summary>
 Public Class RunReportTests
@@ -47,7 +47,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job2_VisitReportForAnotherVisitWritesHeaderBodyFooterAndLogsTheRun()
+    Public Sub VisitReportForAnotherVisitWritesHeaderBodyFooterAndLogsTheRun()
         Dim frm = OpenFromMenu()
         Try
             PickReport(frm, 12)
@@ -75,7 +75,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job2_DateRangeJoinsTheCaseVisitsAndNotesInTheRangeInDateOrder()
+    Public Sub DateRangeJoinsTheCaseVisitsAndNotesInTheRangeInDateOrder()
         Dim frm = OpenFromMenu()
         Try
             PickReport(frm, 12)
@@ -101,7 +101,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job2_BlankCaseJoinsEveryCaseOfThePatient()
+    Public Sub BlankCaseJoinsEveryCaseOfThePatient()
         Dim frm = OpenFromMenu()
         Try
             PickReport(frm, 12)
@@ -121,7 +121,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job2_RunWithoutReportOrOtherDateShowsItsMessageAndWritesNothing()
+    Public Sub RunWithoutReportOrOtherDateShowsItsMessageAndWritesNothing()
         Dim frm = OpenFromMenu()
         Try
             PickReport(frm, 12)
@@ -144,7 +144,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job2_AnExistingReportFileIsKeptOnNoAndReplacedOnYes()
+    Public Sub AnExistingReportFileIsKeptOnNoAndReplacedOnYes()
         Dim frm = OpenFromMenu()
         Try
             PickReport(frm, 12)
@@ -167,7 +167,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job3_CallerRunsByOfficeForTheRangeAndExportsToTheGivenPath()
+    Public Sub CallerRunsByOfficeForTheRangeAndExportsToTheGivenPath()
         Seed()
         Dim dir = Path.Combine(Path.GetTempPath(), "runreport9200") & "\"
         Directory.CreateDirectory(dir)
@@ -191,7 +191,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job3_CallerPicksTheCaseAndLastVisit()
+    Public Sub CallerPicksTheCaseAndLastVisit()
         Seed()
         swglobals.gnCurrentPatientId = 9200
         Dim dir = Path.Combine(Path.GetTempPath(), "runreport9200") & "\"
@@ -214,7 +214,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job9_ExternalFileOpensAndSchedulerReportsGetTheirDates()
+    Public Sub ExternalFileOpensAndSchedulerReportsGetTheirDates()
         Seed()
         Dim script = Path.Combine(swglobals.gApplicationExeDirectory.TrimEnd("\"c), "Reports", "run9290.sh")
         Dim opened = script.Replace(".sh", ".opened")
@@ -265,7 +265,7 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
-    Public Sub Job10_CustomTitlePickerGivesTheTitleAndTemplateUsed()
+    Public Sub CustomTitlePickerGivesTheTitleAndTemplateUsed()
         Dim template = swglobals.gApplicationExeDirectory & "Reports\RunTitle9200.rtf"
         File.WriteAllText(template.Replace("\", "/"), "{\rtf1 Title template 9200: [%ReportTitle%] [%ReportBody%]}")
         Dim frm = OpenFromMenu()

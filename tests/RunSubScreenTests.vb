@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 4 to 8: reports the Run screen (frmReportConfiguration) builds through its sub-screens
+''' Reports the Run screen (frmReportConfiguration) builds through its sub-screens
 ''' (compare visits, x-ray, letters, graphing) and its letter and office builders. Test data uses
 ''' ids 9300-9399: patient 9300 (case 9300, referred by 9301) with visits 9301 and 9302.
 ''' </summary>

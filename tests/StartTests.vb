@@ -1,4 +1,4 @@
-''' <summary>Job 1: the start opens the main window connected to the database.</summary>
+''' <summary>The start opens the main window connected to the database.</summary>
 Public Class StartTests
 
     <Fact>
