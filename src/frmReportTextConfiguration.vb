@@ -204,7 +204,7 @@ Public Class frmReportTextConfiguration
         If checkData() = False Then Exit Sub
         Dim lblId As Integer, strStatus As String
         Dim strSQL As String
-        Dim dbCmdOracle As SqlCommand
+        Dim dbCommand As SqlCommand
         lblId = getMaxId(_labelId)
         If lblId = 0 Then
             MessageBox(Me.Handle, "Error in inserting record ..!!", Me.Text, vbInformation)
@@ -217,9 +217,9 @@ Public Class frmReportTextConfiguration
             strSQL = "Insert into report_custom_label(label_id, lang_id, custom_txt_id, label_code, label_desc, active)" & _
                     "values(" & _labelId & "," & LanguageId & "," & lblId & ",'Ref'," & _
                     "@label_desc,'" & strStatus.Trim & "')"
-            dbCmdOracle = New SqlCommand(strSQL, gDBConnection1)
-            dbCmdOracle.Parameters.AddWithValue("@label_desc", txtMessage.Text.Trim)
-            dbCmdOracle.ExecuteNonQuery()
+            dbCommand = New SqlCommand(strSQL, gDBConnection1)
+            dbCommand.Parameters.AddWithValue("@label_desc", txtMessage.Text.Trim)
+            dbCommand.ExecuteNonQuery()
             MessageBox(Me.Handle, "Values Saved Sucessfully..!!", Me.Text, vbInformation)
             txtMessage.Text = ""
             cmbStatus.Text = ""
@@ -228,7 +228,7 @@ Public Class frmReportTextConfiguration
             MessageBox(Me.Handle, "Error in inserting record ..!!", Me.Text, vbInformation)
             Exit Sub
         Finally
-            dbCmdOracle.Dispose()
+            dbCommand.Dispose()
         End Try
         loadValues(_labelId)
     End Sub
@@ -267,7 +267,7 @@ Public Class frmReportTextConfiguration
         If checkData() = False Then Exit Sub
         Dim _lblId As Integer, strStatus As String
         Dim strSQL As String
-        Dim dbCmdOracle As SqlCommand
+        Dim dbCommand As SqlCommand
         _lblId = getMaxId(_labelId)
         strStatus = "N"
         If cmbStatus.Text = "Active" Then strStatus = "Y"
@@ -280,9 +280,9 @@ Public Class frmReportTextConfiguration
                     " active = '" & strStatus.Trim & "' " & _
                     " Where label_id = " & _labelId & " AND custom_txt_id = " & _custom_id & _
                     " AND  lang_id = " & LanguageId
-            dbCmdOracle = New SqlCommand(strSQL, gDBConnection1)
-            dbCmdOracle.Parameters.AddWithValue("@label_desc", txtMessage.Text.Trim)
-            If dbCmdOracle.ExecuteNonQuery() = 0 Then
+            dbCommand = New SqlCommand(strSQL, gDBConnection1)
+            dbCommand.Parameters.AddWithValue("@label_desc", txtMessage.Text.Trim)
+            If dbCommand.ExecuteNonQuery() = 0 Then
                 MessageBox(Me.Handle, "Select a record of the current language to update ..!!", Me.Text, vbInformation)
                 Exit Sub
             End If
@@ -293,7 +293,7 @@ Public Class frmReportTextConfiguration
             Exit Sub
         Finally
 
-            If Not dbCmdOracle Is Nothing Then dbCmdOracle.Dispose()
+            If Not dbCommand Is Nothing Then dbCommand.Dispose()
         End Try
         loadValues(_labelId)
     End Sub
