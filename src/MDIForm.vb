@@ -40,7 +40,7 @@ Public Class MDIForm
             IsNothing(VisitId) Or _
             IsNothing(LanguageId) Or _
             IsNothing(UserName)) Then
-            MessageBox(Me.Handle, "Invalid parameters passed ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Invalid parameters passed ..!!", Me.Text, vbInformation)
             Return
         Else
             getConnection() 'Get the connection Info

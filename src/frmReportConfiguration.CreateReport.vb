@@ -68,7 +68,7 @@ Partial Public Class frmReportConfiguration
             Next
 
             If IsNothing(_rptName) Or IsNothing(_rptId) Then
-                MessageBox(Me.Handle, "Please select a report to run.", Me.Text, 64)
+                MessageBox(Me.Handle, "Please select a report to run.", Me.Text, vbInformation)
                 lvReportsDisplay.Focus.ToString()
 
                 Exit Sub
@@ -83,7 +83,7 @@ Partial Public Class frmReportConfiguration
 
             If _rptId >= 120 And _rptId <= 124 Then 'Daily living report
                 If cmbOffice.Text = "" Then
-                    MessageBox(Me.Handle, "Please select an office for this report to run.", Me.Text, 64)
+                    MessageBox(Me.Handle, "Please select an office for this report to run.", Me.Text, vbInformation)
                     Exit Sub
                 Else
                     ' For these reports the office's SelectedValue goes into _visitId, so
@@ -671,12 +671,12 @@ Format(CDate(dtpFromDate.Text), "yyyy_MM_dd") & "_TO_" & Format(CDate(dtpToDate.
                 End If
 
             Else
-                MessageBox(Me.Handle, "Could not open the file .....!!", Me.Text, 64)
+                MessageBox(Me.Handle, "Could not open the file .....!!", Me.Text, vbInformation)
 
             End If
         Catch ex As Exception
             Debug.WriteLine("Export exception " & ex.ToString)
-            MessageBox(Me.Handle, ex.ToString, Me.Text, 64)
+            MessageBox(Me.Handle, ex.ToString, Me.Text, vbInformation)
 
             Exit Sub
         Finally

@@ -41,7 +41,7 @@ Partial Public Class frmReportConfiguration
         Next
 
         If IsNothing(_rptName) Or IsNothing(_rptId) Then
-            MessageBox(Me.Handle, "Pls select the report name...!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Pls select the report name...!!", Me.Text, vbInformation)
             lvReportsDisplay.Focus.ToString()
         Else
             Dim frm2 As New frmReportExplorer(_rptId, _rptName)

@@ -63,7 +63,7 @@ Partial Public Class frmReportConfiguration
 				fullPath = gApplicationExeDirectory & "Reports\" & item.SubItems(3).Text
 			Next
 			If IsNothing(_rptName) Or IsNothing(_rptId) Then
-				main_module.MessageBox(Handle, "Please select a report to run.", Text, 64)
+				main_module.MessageBox(Handle, "Please select a report to run.", Text, vbInformation)
 				lvReportsDisplay.Focus()
 				Exit Sub
 			End If

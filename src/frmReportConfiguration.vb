@@ -84,7 +84,7 @@ Partial Public Class frmReportConfiguration
             ' With no visits or notes there is nothing to pick, so focus goes back to the
             ' last-visit option. Style 64 is the information icon.
             If .Items.Count = 0 Then
-                MessageBox(Me.Handle, "There are no prior visits...!!", Me.Text, 64)
+                MessageBox(Me.Handle, "There are no prior visits...!!", Me.Text, vbInformation)
                 rbLastVisit.Enabled = True
                 rbLastVisit.Focus()
 
@@ -120,7 +120,7 @@ Partial Public Class frmReportConfiguration
             _rptId = i.SubItems.Item(1).Text
         Next
         If IsNothing(_rptName) Or IsNothing(_rptId) Then
-            MessageBox(Me.Handle, "Pls select the report name...!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Pls select the report name...!!", Me.Text, vbInformation)
             lvReportsDisplay.Focus().ToString()
 
         Else
@@ -206,7 +206,7 @@ Partial Public Class frmReportConfiguration
         Catch ex As Exception
 
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
-            MessageBox(Me.Handle, "Unable to load the report list...!!", Me.Text, 16)
+            MessageBox(Me.Handle, "Unable to load the report list...!!", Me.Text, vbCritical)
         Finally
             If Not drRep Is Nothing Then drRep.Close()
             cmdRep.Dispose()

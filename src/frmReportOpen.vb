@@ -34,7 +34,7 @@ Public Class frmReportOpen
         ' The path is checked before either branch, so neither an insert nor an update stores a
         ' missing executable.
         If Not System.IO.File.Exists(txtExeFile.Text.Trim) Then
-            main_module.MessageBox(Me.Handle, "Location file does not exists ..!!", Me.Text, 64)
+            main_module.MessageBox(Me.Handle, "Location file does not exists ..!!", Me.Text, vbInformation)
             Exit Sub
         End If
 
@@ -44,7 +44,7 @@ Public Class frmReportOpen
             comboExists = getOpenName(cmbOpenWith.Text.Trim)
             nameExists = getOpenName(txtName.Text.Trim)
         Catch exp As Exception
-            main_module.MessageBox(Me.Handle, "Error in reading records ..!!", Me.Text, 64)
+            main_module.MessageBox(Me.Handle, "Error in reading records ..!!", Me.Text, vbInformation)
             Exit Sub
         End Try
 
@@ -53,7 +53,7 @@ Public Class frmReportOpen
         If comboExists And checkValues() Then
             If nameExists AndAlso Not String.Equals(txtName.Text.Trim, cmbOpenWith.Text.Trim, StringComparison.OrdinalIgnoreCase) Then
                 Debug.WriteLine("Can not update the duplicate / null record..!!")
-                main_module.MessageBox(Me.Handle, "Can not update duplicate record ..!!", Me.Text, 64)
+                main_module.MessageBox(Me.Handle, "Can not update duplicate record ..!!", Me.Text, vbInformation)
                 Exit Sub
             End If
             Dim updateQuery As String
@@ -71,10 +71,10 @@ Public Class frmReportOpen
                 updateCMD.Parameters.AddWithValue("@new_open_with", txtName.Text.Trim)
                 updateCMD.Parameters.AddWithValue("@open_with", cmbOpenWith.Text.Trim)
                 updateCMD.ExecuteNonQuery()
-                main_module.MessageBox(Me.Handle, "Values Updated Sucessfully..!!", Me.Text, 64)
+                main_module.MessageBox(Me.Handle, "Values Updated Sucessfully..!!", Me.Text, vbInformation)
             Catch exp As Exception
                 Debug.WriteLine("Error in updating the record..!!" & exp.Message)
-                main_module.MessageBox(Me.Handle, "Error in updating record ..!!", Me.Text, 64)
+                main_module.MessageBox(Me.Handle, "Error in updating record ..!!", Me.Text, vbInformation)
                 ' Leaving here skips the reload below, so the user's entries stay on screen after
                 ' a failure.
                 Exit Sub
@@ -96,21 +96,21 @@ Public Class frmReportOpen
                     myCMD.Parameters.AddWithValue("@open_with", txtName.Text.Trim)
                     myCMD.Parameters.AddWithValue("@exe_location", txtExeFile.Text.Trim)
                     myCMD.ExecuteNonQuery()
-                    main_module.MessageBox(Me.Handle, "Values Saved Sucessfully..!!", Me.Text, 64)
+                    main_module.MessageBox(Me.Handle, "Values Saved Sucessfully..!!", Me.Text, vbInformation)
                 Catch exp As Exception
                     Debug.WriteLine("Error in inserting the record..!!" & exp.Message)
-                    main_module.MessageBox(Me.Handle, "Error in inserting record ..!!", Me.Text, 64)
+                    main_module.MessageBox(Me.Handle, "Error in inserting record ..!!", Me.Text, vbInformation)
                     Exit Sub
                 Finally
                     myCMD.Dispose()
                 End Try
             Else
                 Debug.WriteLine("Can not update the duplicate / null record..!!")
-                main_module.MessageBox(Me.Handle, "Can not update duplicate record ..!!", Me.Text, 64)
+                main_module.MessageBox(Me.Handle, "Can not update duplicate record ..!!", Me.Text, vbInformation)
             End If
         Else
             Debug.WriteLine("Can not update an non-existing record..!!")
-            main_module.MessageBox(Me.Handle, "Can not update an non-existing record ..!!", Me.Text, 64)
+            main_module.MessageBox(Me.Handle, "Can not update an non-existing record ..!!", Me.Text, vbInformation)
         End If
 
         ' Load the combo box with all the values again
@@ -128,7 +128,7 @@ Public Class frmReportOpen
         Try
             comboExists = getOpenName(cmbOpenWith.Text.Trim)
         Catch exp As Exception
-            main_module.MessageBox(Me.Handle, "Error in reading records ..!!", Me.Text, 64)
+            main_module.MessageBox(Me.Handle, "Error in reading records ..!!", Me.Text, vbInformation)
             Exit Sub
         End Try
         If comboExists And checkValues() Then
@@ -141,17 +141,17 @@ Public Class frmReportOpen
                 updateCMD = New SqlClient.SqlCommand(deleteQuery, melralin.solutions.globals.swglobals.gDBConnection1)
                 updateCMD.Parameters.AddWithValue("@open_with", cmbOpenWith.Text.Trim)
                 updateCMD.ExecuteNonQuery()
-                main_module.MessageBox(Me.Handle, "Values Deleted Sucessfully..!!", Me.Text, 64)
+                main_module.MessageBox(Me.Handle, "Values Deleted Sucessfully..!!", Me.Text, vbInformation)
             Catch exp As Exception
                 Debug.WriteLine("Error in deleting the record..!!" & exp.Message)
-                main_module.MessageBox(Me.Handle, "Error in deleting record ..!!", Me.Text, 64)
+                main_module.MessageBox(Me.Handle, "Error in deleting record ..!!", Me.Text, vbInformation)
                 Exit Sub
             Finally
                 updateCMD.Dispose()
             End Try
         Else
             Debug.WriteLine("Can not delete an non-existing record..!!")
-            main_module.MessageBox(Me.Handle, "Can not delete an non-existing record ..!!", Me.Text, 64)
+            main_module.MessageBox(Me.Handle, "Can not delete an non-existing record ..!!", Me.Text, vbInformation)
         End If
 
         ' Load the combo box with all the values again

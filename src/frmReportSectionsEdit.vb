@@ -79,13 +79,13 @@ Public Class frmReportSectionsEdit
 
             mystring = "Data is updated successfully ..!!"
             mytitle = Me.Text
-            MessageBox(Me.Handle, mystring, mytitle, 64L)
+            MessageBox(Me.Handle, mystring, mytitle, vbInformation)
             Me.Text = mytitle
 
         Else
             mystring = "Error in updating the data ..!!"
             mytitle = Me.Text
-            MessageBox(Me.Handle, mystring, mytitle, 64L)
+            MessageBox(Me.Handle, mystring, mytitle, vbInformation)
             Me.Text = mytitle
         End If
 
@@ -130,7 +130,7 @@ Public Class frmReportSectionsEdit
         Catch ex As Exception
             Debug.WriteLine("Exception ..!!!! " & ex.Message)
             pbSave.Enabled = False
-            MessageBox(Me.Handle, "Error in loading the data ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Error in loading the data ..!!", Me.Text, vbInformation)
         Finally
             If myReader IsNot Nothing Then myReader.Close()
             mycommandObj.Dispose()

@@ -38,7 +38,7 @@ Partial Public Class frmReportSectionsList
         Dim frmReportSectionsEdit As frmReportSectionsEdit
         Try
             If assignValues() = False Then
-                MessageBox(Me.Handle, "Pls select the report description...!!", Me.Text, 64)
+                MessageBox(Me.Handle, "Pls select the report description...!!", Me.Text, vbInformation)
                 lvRepSections.Focus()
                 Return
             End If
@@ -47,7 +47,7 @@ Partial Public Class frmReportSectionsList
             frmReportSectionsEdit.Show()
         Catch ex As Exception
             Debug.WriteLine("Error occured showing form " & ex.Message)
-            MessageBox(Me.Handle, "Error occured showing form " & ex.Message, Me.Text, 64)
+            MessageBox(Me.Handle, "Error occured showing form " & ex.Message, Me.Text, vbInformation)
         End Try
     End Sub
 
@@ -55,7 +55,7 @@ Partial Public Class frmReportSectionsList
         Dim frmReportSubSectionsList As frmReportSubSectionsList
         Try
             If assignValues() = False Then
-                MessageBox(Me.Handle, "Pls select the report description...!!", Me.Text, 64)
+                MessageBox(Me.Handle, "Pls select the report description...!!", Me.Text, vbInformation)
                 lvRepSections.Focus()
                 Return
             End If
@@ -137,7 +137,7 @@ Partial Public Class frmReportSectionsList
 
     Private Sub formLoad()
         If IsNothing(_rptName) Then
-            MessageBox(Me.Handle, "Invalid parameters passed ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Invalid parameters passed ..!!", Me.Text, vbInformation)
             Return
         End If
 
@@ -162,7 +162,7 @@ Partial Public Class frmReportSectionsList
         ' seqNo stays 0 when nothing is selected, because the loop above never runs. A row whose
         ' stored seq_no is 0 is treated the same way.
         If seqNo = 0 Then
-            MessageBox(Me.Handle, "Select a record to MoveUp ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Select a record to MoveUp ..!!", Me.Text, vbInformation)
             Return
         End If
 
@@ -173,7 +173,7 @@ Partial Public Class frmReportSectionsList
 
         ' An index of -1 means the selected row was already first.
         If index = -1 Then
-            MessageBox(Me.Handle, "Can not move up ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Can not move up ..!!", Me.Text, vbInformation)
             Return
         End If
 
@@ -193,7 +193,7 @@ Partial Public Class frmReportSectionsList
         ' them in either order changes the same two rows.
         If firstDone AndAlso Not updateRecord(seqNo, newSecId) Then
             updateRecord(seqNo, sectId)
-            MessageBox(Me.Handle, "Could not move the record ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Could not move the record ..!!", Me.Text, vbInformation)
         End If
 
         ' Reloading re-sorts the rows by their new seq_no, so list positions again follow print
@@ -212,7 +212,7 @@ Partial Public Class frmReportSectionsList
         Next
 
         If seqNo = 0 Then
-            MessageBox(Me.Handle, "Select a record to MoveDown ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Select a record to MoveDown ..!!", Me.Text, vbInformation)
             Return
         End If
 
@@ -223,7 +223,7 @@ Partial Public Class frmReportSectionsList
 
         ' An index past the end means the selected row was already last.
         If index > Me.lvRepSections.Items.Count - 1 Then
-            MessageBox(Me.Handle, "Can not move down ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Can not move down ..!!", Me.Text, vbInformation)
             Return
         End If
 
@@ -238,7 +238,7 @@ Partial Public Class frmReportSectionsList
         Dim firstDone As Boolean = updateRecord(newSeqNo, sectId)
         If firstDone AndAlso Not updateRecord(seqNo, newSecId) Then
             updateRecord(seqNo, sectId)
-            MessageBox(Me.Handle, "Could not move the record ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Could not move the record ..!!", Me.Text, vbInformation)
         End If
 
         loadValues(_rptId)

@@ -72,7 +72,7 @@ Public Class frmReportSubSectionsEdit
         Catch exp As Exception
             Debug.WriteLine("Exception ..!!!! " & exp.Message)
             pbSave1.Enabled = False
-            MessageBox(Me.Handle, "Error in loading the data ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Error in loading the data ..!!", Me.Text, vbInformation)
         Finally
             If sqlReader IsNot Nothing Then sqlReader.Close()
             sqlCmd.Dispose()
@@ -127,9 +127,9 @@ Public Class frmReportSubSectionsEdit
         ' The name is trimmed before saving, and the text box caps it at 49 characters.
         Result = saveValue(txtSubSecName.Text.Trim, printHeading.Trim, _subSectId)
         If Result Then
-            MessageBox(Me.Handle, "Data is updated successfully ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Data is updated successfully ..!!", Me.Text, vbInformation)
         Else
-            MessageBox(Me.Handle, "Error in updating the data ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Error in updating the data ..!!", Me.Text, vbInformation)
         End If
     End Sub
 #End Region

@@ -39,7 +39,7 @@ Partial Public Class frmReportSubSectionsList
             Dim item As ListViewItem = Nothing
             If lvSubRepSec.SelectedItems.Count > 0 Then item = lvSubRepSec.SelectedItems(0)
             If item Is Nothing Then
-                MessageBox(Me.Handle, "Pls select the report description...!!", Me.Text, 64)
+                MessageBox(Me.Handle, "Pls select the report description...!!", Me.Text, vbInformation)
                 lvSubRepSec.Focus()
             Else
                 ' Column 4 is the hidden sub_sect_id, and the text is converted to Integer
@@ -57,7 +57,7 @@ Partial Public Class frmReportSubSectionsList
     Private Sub btnConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfig.Click
         Try
             If Not assignValues() Then
-                MessageBox(Me.Handle, "Pls select the report description...!!", Me.Text, 64)
+                MessageBox(Me.Handle, "Pls select the report description...!!", Me.Text, vbInformation)
                 lvSubRepSec.Focus()
             Else
                 Dim FrmreportsubConfig As New frmReportTextConfiguration(_rptId, _sectId, _subSectId, _rptName, _sectName, _subSectName, _labelId, -1)
@@ -147,7 +147,7 @@ Partial Public Class frmReportSubSectionsList
 
     Private Sub formLoad()
         If IsNothing(_rptId) Or IsNothing(_rptName) Then
-            MessageBox(Me.Handle, "Invalid parameters passed ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Invalid parameters passed ..!!", Me.Text, vbInformation)
         Else
             txtReportName.Text = _rptName
             txtSectionName.Text = _sectName
@@ -174,14 +174,14 @@ Partial Public Class frmReportSubSectionsList
         ' seqNo stays 0 when nothing is selected, so a row stored with seq_no 0 is also treated as
         ' no selection.
         If seqNo = 0 Then
-            MessageBox(Me.Handle, "Select a record to MoveUp ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Select a record to MoveUp ..!!", Me.Text, vbInformation)
         Else
             mainClass = New main_class
             seq = mainClass.getIndex(i.Text, lvSubRepSec, Me) - 1
             mainClass = Nothing
             ' A result of -1 is taken to mean the selected row is already at the top.
             If seq = -1 Then
-                MessageBox(Me.Handle, "Can not move up ..!!", Me.Text, 64)
+                MessageBox(Me.Handle, "Can not move up ..!!", Me.Text, vbInformation)
                 Exit Sub
             End If
             i = lvSubRepSec.Items.Item(seq)
@@ -209,14 +209,14 @@ Partial Public Class frmReportSubSectionsList
             subSecId = i.SubItems(4).Text
         Next
         If seqNo = 0 Then
-            MessageBox(Me.Handle, "Select a record to MoveDown ..!!", Me.Text, 64)
+            MessageBox(Me.Handle, "Select a record to MoveDown ..!!", Me.Text, vbInformation)
         Else
             mainClass = New main_class
             seq = mainClass.getIndex(i.Text, lvSubRepSec, Me) + 1
             mainClass = Nothing
             ' Stops at the last row, because Items.Item(seq) would fail past the end.
             If seq > lvSubRepSec.Items.Count - 1 Then
-                MessageBox(Me.Handle, "Can not move down ..!!", Me.Text, 64)
+                MessageBox(Me.Handle, "Can not move down ..!!", Me.Text, vbInformation)
                 Exit Sub
             End If
 
@@ -247,7 +247,7 @@ Partial Public Class frmReportSubSectionsList
                 Return True
             Catch ex As Exception
                 Debug.WriteLine("Error in updating the value " + ex.Message)
-                MessageBox(Me.Handle, "Error in updating the value " + ex.Message, Me.Text, 64)
+                MessageBox(Me.Handle, "Error in updating the value " + ex.Message, Me.Text, vbInformation)
                 Return False
             End Try
         Finally
