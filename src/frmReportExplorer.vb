@@ -14,8 +14,6 @@ Public Class frmReportExplorer
     ''' already built".
     ''' </summary>
     Private isLoaded As Boolean
-    ' Set by SwapSection and SwapSubSection once both seq_no writes have succeeded.
-    Private _swapDone As Boolean
 
     Public Sub New(ByVal psReportId As Integer, ByVal psReportName As String)
 
@@ -410,13 +408,13 @@ Public Class frmReportExplorer
         End If
         Dim parentNode As TreeNode = tvNode.Parent
         Dim index As Integer = tvNode.Index
-        _swapDone = False
+        Dim swapped As Boolean = False
         If TypeOf (tvNode.Tag) Is ReportSection Then
-            SwapSection(parentNode, index, increment)
+            swapped = SwapSection(parentNode, index, increment)
         ElseIf TypeOf (tvNode.Tag) Is ReportSubSection Then
-            SwapSubSection(parentNode, index, increment)
+            swapped = SwapSubSection(parentNode, index, increment)
         End If
-        If Not _swapDone Then
+        If Not swapped Then
             Exit Sub
         End If
 
@@ -435,7 +433,7 @@ Public Class frmReportExplorer
     End Sub
 
     'Swap the SeqNo of 2 sections, the one @ index and index+increment
-    Private Sub SwapSubSection(ByVal parentNode As TreeNode, ByVal index As Integer, ByVal increment As Integer)
+    Private Function SwapSubSection(ByVal parentNode As TreeNode, ByVal index As Integer, ByVal increment As Integer) As Boolean
         ' If either node is not a sub-section, nothing is written. With seq 20 here and 10 on the
         ' neighbour, the neighbour gets 20 and this node gets 10.
         Dim newSub, secondSub As ReportSubSection
@@ -444,57 +442,57 @@ Public Class frmReportExplorer
             newsub = CType(parentNode.Nodes(index).Tag, ReportSubSection)
             newSeqNo = newsub.SeqNo
         Else
-            Exit Sub
+            Exit Function
         End If
         If TypeOf (parentNode.Nodes(index + increment).Tag) Is ReportSubSection Then
             secondSub = CType(parentNode.Nodes(index + increment).Tag, ReportSubSection)
             secondSeqNo = secondSub.SeqNo
         Else
-            Exit Sub
+            Exit Function
         End If
 
         ' The neighbour is written first; if that write fails, this node's row is left untouched.
         If secondSub.UpdateSeqNo(_rptId, newSeqNo) = False Then
-            Exit Sub
+            Exit Function
         End If
         If newsub.UpdateSeqNo(_rptId, secondSeqNo) = False Then
             secondSub.UpdateSeqNo(_rptId, secondSeqNo)
-            Exit Sub
+            Exit Function
         End If
-        _swapDone = True
+        Return True
 
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Same swap as SwapSubSection, but for section rows: the neighbour is written first, then the
     ''' selected section.
     ''' </summary>
-    Private Sub SwapSection(ByVal parentNode As TreeNode, ByVal index As Integer, ByVal increment As Integer)
+    Private Function SwapSection(ByVal parentNode As TreeNode, ByVal index As Integer, ByVal increment As Integer) As Boolean
         Dim newSect, secondSect As ReportSection
         Dim newSeqNo, secondSeqNo As Integer
         If TypeOf (parentNode.Nodes(index).Tag) Is ReportSection Then
             newSect = CType(parentNode.Nodes(index).Tag, ReportSection)
             newSeqNo = newSect.SeqNo
         Else
-            Exit Sub
+            Exit Function
         End If
         If TypeOf (parentNode.Nodes(index + increment).Tag) Is ReportSection Then
             secondSect = CType(parentNode.Nodes(index + increment).Tag, ReportSection)
             secondSeqNo = secondSect.SeqNo
         Else
-            Exit Sub
+            Exit Function
         End If
 
         If secondSect.UpdateSeqNo(_rptId, newSeqNo) = False Then
-            Exit Sub
+            Exit Function
         End If
         If newSect.UpdateSeqNo(_rptId, secondSeqNo) = False Then
             secondSect.UpdateSeqNo(_rptId, secondSeqNo)
-            Exit Sub
+            Exit Function
         End If
-        _swapDone = True
+        Return True
 
-    End Sub
+    End Function
 
     Private Sub btnConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConfig.Click
 

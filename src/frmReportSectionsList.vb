@@ -187,11 +187,10 @@ Partial Public Class frmReportSectionsList
         newSecId = CInt(new_lvItems.SubItems(3).Text)
 
         'update the table 
-        Dim firstDone As Boolean = updateRecord(newSeqNo, sectId)
         ' The selected row takes the neighbour's seq_no and the neighbour takes the selected
         ' row's, for example 2 and 3 become 3 and 2. Each update is keyed by sect_id, so running
         ' them in either order changes the same two rows.
-        If firstDone AndAlso Not updateRecord(seqNo, newSecId) Then
+        If updateRecord(newSeqNo, sectId) AndAlso Not updateRecord(seqNo, newSecId) Then
             updateRecord(seqNo, sectId)
             MessageBox(Me.Handle, "Could not move the record ..!!", Me.Text, vbInformation)
         End If
@@ -235,8 +234,7 @@ Partial Public Class frmReportSectionsList
         newSecId = CInt(new_lvItems.SubItems(3).Text)
 
         'update the table 
-        Dim firstDone As Boolean = updateRecord(newSeqNo, sectId)
-        If firstDone AndAlso Not updateRecord(seqNo, newSecId) Then
+        If updateRecord(newSeqNo, sectId) AndAlso Not updateRecord(seqNo, newSecId) Then
             updateRecord(seqNo, sectId)
             MessageBox(Me.Handle, "Could not move the record ..!!", Me.Text, vbInformation)
         End If
