@@ -455,7 +455,7 @@ Partial Public Class generateReport
                         pic = CType(rcd3.GetValue(0), Byte())
                         ms = New System.IO.MemoryStream(pic)
 
-                        TempImage = Image.FromStream(ms)
+                        TempImage = New Bitmap(Image.FromStream(ms))
                         ms.Close()
 
                         resturnResult = Melralin.Solutions.Rtf.Helpers.GetRtfImage(TempImage)
@@ -499,7 +499,7 @@ Partial Public Class generateReport
 
                         If columnName = "fam_doc_info" Then
                             '*** Check the null values
-                            If rcd3.IsDBNull(0) Or rcd3.GetValue(0) = "" Then
+                            If rcd3.IsDBNull(0) OrElse rcd3.GetValue(0) = "" Then
                             Else
                                 If Not rcd3.IsDBNull(0) Then
                                     fName = rcd3.GetString(0)
@@ -528,7 +528,7 @@ Partial Public Class generateReport
 
                         If columnName = "fam_chiro_info" Then
                             '*** Check the null values
-                            If rcd3.IsDBNull(0) Or rcd3.GetValue(0) = "" Then
+                            If rcd3.IsDBNull(0) OrElse rcd3.GetValue(0) = "" Then
                             Else
                                 If Not rcd3.IsDBNull(0) Then
                                     fName = rcd3.GetString(0)
@@ -557,7 +557,7 @@ Partial Public Class generateReport
 
                         If columnName = "fam_surg_info" Then
                             '*** Check the null values
-                            If rcd3.IsDBNull(2) Or rcd3.GetValue(2) = "" Then 'LastRecd
+                            If rcd3.IsDBNull(2) OrElse rcd3.GetValue(2) = "" Then 'LastRecd
                                 If rcd3.IsDBNull(1) Then
                                 Else
                                     resturnResult = MakeSenFamSurgInfo(CType(rcd3.GetValue(1), String), "")
@@ -566,7 +566,7 @@ Partial Public Class generateReport
 
                             Else
                                 If rcd3.IsDBNull(1) Then
-                                    If rcd3.IsDBNull(2) Or rcd3.GetValue(2) = "" Then
+                                    If rcd3.IsDBNull(2) OrElse rcd3.GetValue(2) = "" Then
                                     Else
                                         resturnResult = MakeSenFamSurgInfo("", CType(rcd3.GetValue(2), String))
                                     End If
@@ -1140,6 +1140,7 @@ Partial Public Class generateReport
                     System.Diagnostics.Debug.WriteLine("Error occured during value setting " & ex.Message)
                 End Try
             End While
+            If tableName = "complaints" Then resturnResult = DescriptionValue
 
         Catch ex As Exception
             System.Diagnostics.Debug.WriteLine("resturnResult => Exception ..!!!! " & ex.Message)

@@ -12,14 +12,15 @@ Public Class EngineTests
         Exec("delete from report_section where rpt_id = 9100")
         Exec("delete from report_sub_section where rpt_id = 9100 or label_id = 9104")
         Exec("delete from report_custom_label where label_id between 9100 and 9199")
-        Exec("delete from report_bind where bind like '<%phys_exam_dynamic_combos.t91%' or bind = '<%complaints.t9100%>'")
+        Exec("delete from report_bind where bind like '<%phys_exam_dynamic_combos.t91%' or bind in ('<%complaints.t9100%>', '<%medicalhistory.fam_surg_info%>')")
         Exec("delete from phys_exam_dynamic_combos where visit_id = 9100")
         For Each t In {"patient", "cases", "visits", "soap", "visit_output"}
             Exec("delete from " & t & " where " & If(t = "cases", "case_id", If(t = "patient", "patient_id", "visit_id")) & " between 9100 and 9199")
         Next
         Exec("delete from patient_complaints where complaint_id = 9100")
         Exec("delete from patient_complaints_detail where complaint_id = 9100")
-        Exec("delete from image_option_types where option_type_id = 9100")
+        Exec("delete from image_option_types where option_type_id in (9100, 9101)")
+        Exec("delete from medicalhistory where case_id = 9100")
         Exec("delete from visit_type where visit_type_id = 9100")
         Exec("delete from report_bind where bind = '<%phys_exam_duties_duress.duties%>'")
         Exec("delete from duress_loss_levels where duress_loss_level_id = 9100")
@@ -41,7 +42,11 @@ Public Class EngineTests
         Exec("insert into phys_exam_dynamic_combos values (9100, 't9102', 'Back')")
         Exec("insert into patient_complaints (complaint_id, visit_id) values (9100, 9100)")
         Exec("insert into image_option_types values (9100, 't9100', 'sharp')")
+        Exec("insert into image_option_types values (9101, 't9100', 'dull')")
         Exec("insert into patient_complaints_detail values (9100, 9100)")
+        Exec("insert into patient_complaints_detail values (9100, 9101)")
+        Exec("insert into report_bind values ('<%medicalhistory.fam_surg_info%>', 'medicalhistory', 'fam_surg_info', 'Test surgery')")
+        Exec("insert into medicalhistory (case_id, SurgDOS) values (9100, '2019-02-03')")
         Exec("insert into report_bind values ('<%phys_exam_duties_duress.duties%>', 'phys_exam_duties_duress', 'duties', 'Test duties')")
         Exec("insert into duress_loss_levels values (9100, 'Lifting')")
         Exec("insert into duress_loss_items values (9100, 9100, 'lift %1 lbs')")
@@ -58,7 +63,8 @@ Public Class EngineTests
               "<S>Also <ListSuffix><%phys_exam_dynamic_combos.t9101%><%phys_exam_dynamic_combos.t9102%>""hurts""""hurt""""L""</ListSuffix>.</S>" &
               "<S>From <Col1><%patient.city%>, <%patient.state%></Col></S>" &
               "<S>Quality: <%complaints.t9100%>.</S>" &
-              "<S>Duties: <%phys_exam_duties_duress.duties%></S>")
+              "<S>Duties: <%phys_exam_duties_duress.duties%></S>" &
+              "<S>Surgery: <%medicalhistory.fam_surg_info%></S>")
         Label(9102, "X-rays: <%visits.xray_desc%>.")
         Label(9103, "<S><Exists><%visits.xray_desc%></Exists>Imaging was reviewed.</S>" &
               "<S>No imaging was taken.<%visits.xray_desc NV%></S>" &
@@ -94,8 +100,9 @@ Public Class EngineTests
         Assert.Contains("Regions: cervical.  ", rtf)
         Assert.Contains("Also neck and back hurt.  ", rtf)
         Assert.Contains("From Lakeside, WI  ", rtf)
-        Assert.Contains("Quality: sharp.  ", rtf)
+        Assert.Contains("Quality: sharp, dull.  ", rtf)
         Assert.Contains("Duties: \b Lifting\b0  \par     lift 20 lbs  ", rtf)
+        Assert.Contains("Surgery: Date the surgery took place was  2019-02-03.", rtf)
         ' The label without its value goes with its heading; conditionals keep or drop sentences.
         Assert.DoesNotContain("Imaging", rtf)
         Assert.DoesNotContain("X-rays", rtf)
