@@ -252,7 +252,7 @@ Partial Public Class generateReport
                         ' pictures are skipped.
                         pic = dataReader.GetValue(1)
                         ms = New System.IO.MemoryStream(pic)
-                        TempImage = System.Drawing.Image.FromStream(ms)
+                        TempImage = New Bitmap(System.Drawing.Image.FromStream(ms))
                         ms.Close()
                         ' Keys are "phys_exam_pictures." plus the column name, for example
                         ' "phys_exam_pictures.body1_combined". Report fields have to use these
@@ -266,7 +266,7 @@ Partial Public Class generateReport
                     If Not dataReader.IsDBNull(3) Then
                         pic = dataReader.GetValue(3)
                         ms = New System.IO.MemoryStream(pic)
-                        TempImage = System.Drawing.Image.FromStream(ms)
+                        TempImage = New Bitmap(System.Drawing.Image.FromStream(ms))
                         ms.Close()
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(2), "Y")
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(3), Helpers.GetRtfImage(TempImage))
@@ -276,7 +276,7 @@ Partial Public Class generateReport
                     If Not dataReader.IsDBNull(5) Then
                         pic = dataReader.GetValue(5)
                         ms = New System.IO.MemoryStream(pic)
-                        TempImage = System.Drawing.Image.FromStream(ms)
+                        TempImage = New Bitmap(System.Drawing.Image.FromStream(ms))
                         ms.Close()
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(4), "Y")
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(5), Helpers.GetRtfImage(TempImage))
@@ -286,7 +286,7 @@ Partial Public Class generateReport
                     If Not dataReader.IsDBNull(7) Then
                         pic = dataReader.GetValue(7)
                         ms = New System.IO.MemoryStream(pic)
-                        TempImage = System.Drawing.Image.FromStream(ms)
+                        TempImage = New Bitmap(System.Drawing.Image.FromStream(ms))
                         ms.Close()
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(6), "Y")
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(7), Helpers.GetRtfImage(TempImage))
@@ -296,7 +296,7 @@ Partial Public Class generateReport
                     If Not dataReader.IsDBNull(9) Then
                         pic = dataReader.GetValue(9)
                         ms = New System.IO.MemoryStream(pic)
-                        TempImage = System.Drawing.Image.FromStream(ms)
+                        TempImage = New Bitmap(System.Drawing.Image.FromStream(ms))
                         ms.Close()
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(8), "Y")
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(9), Helpers.GetRtfImage(TempImage))
@@ -306,7 +306,7 @@ Partial Public Class generateReport
                     If Not dataReader.IsDBNull(11) Then
                         pic = dataReader.GetValue(11)
                         ms = New System.IO.MemoryStream(pic)
-                        TempImage = System.Drawing.Image.FromStream(ms)
+                        TempImage = New Bitmap(System.Drawing.Image.FromStream(ms))
                         ms.Close()
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(10), "Y")
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(11), Helpers.GetRtfImage(TempImage))
@@ -316,7 +316,7 @@ Partial Public Class generateReport
                     If Not dataReader.IsDBNull(13) Then
                         pic = dataReader.GetValue(13)
                         ms = New System.IO.MemoryStream(pic)
-                        TempImage = System.Drawing.Image.FromStream(ms)
+                        TempImage = New Bitmap(System.Drawing.Image.FromStream(ms))
                         ms.Close()
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(12), "Y")
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(13), Helpers.GetRtfImage(TempImage))
@@ -326,7 +326,7 @@ Partial Public Class generateReport
                     If Not dataReader.IsDBNull(15) Then
                         pic = dataReader.GetValue(15)
                         ms = New System.IO.MemoryStream(pic)
-                        TempImage = System.Drawing.Image.FromStream(ms)
+                        TempImage = New Bitmap(System.Drawing.Image.FromStream(ms))
                         ms.Close()
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(14), "Y")
                         _hashTable.Add("phys_exam_pictures." + dataReader.GetName(15), Helpers.GetRtfImage(TempImage))
