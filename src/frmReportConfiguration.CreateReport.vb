@@ -574,10 +574,10 @@ Format(CDate(dtpFromDate.Text), "yyyy_MM_dd") & "_TO_" & Format(CDate(dtpToDate.
 
                         If Not CurrentProviderImage Is Nothing Then
                             m = New Bitmap(CurrentProviderImage, CInt(CurrentProviderImage.Width * 0.4), CInt(CurrentProviderImage.Height * 0.4))
-                            rptHeaderInfo.SignOutSignature = Helpers.GetRtfImage(m)
+                            rptHeaderInfo.ProviderSignature = Helpers.GetRtfImage(m)
                         End If
 
-                        rptTemplate = rptTemplate.Replace("[%ProviderSignature%]", Helpers.GetRtfImage(m))
+                        rptTemplate = rptTemplate.Replace("[%ProviderSignature%]", rptHeaderInfo.ProviderSignature)
                         rptTemplate = rptTemplate.Replace("[%ProviderName%]", CurrentProviderName)
 
                         ' Marker tokens are stripped only for custom templates; for other
@@ -643,6 +643,10 @@ Format(CDate(dtpFromDate.Text), "yyyy_MM_dd") & "_TO_" & Format(CDate(dtpToDate.
                             System.Windows.Forms.MessageBox.Show("The report did not generate any data.  Please check your search criteria.")
                         End If
 
+                        Exit Sub
+                    End If
+                    If ReturnReport = True Then
+                        ReportOutput = rptTemplate
                         Exit Sub
                     End If
                 End If

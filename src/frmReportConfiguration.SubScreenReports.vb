@@ -195,9 +195,10 @@ Partial Public Class frmReportConfiguration
             rsSig = dbHelper.ExecuteReader(swglobals.gDBConnection1, CommandType.Text, sqlText)
             Do While rsSig.Read
                 ' sig is one structure reused for every row. Clearing these fields stops a
-                ' provider with no signature from getting the previous row's RTF or text.
+                ' provider with no signature from getting the previous row's RTF, text or image.
                 sig.ProviderSignature = ""
                 sig.ProviderSignatureText = ""
+                sig.ProviderImage = Nothing
                 sig.ProviderId = swglobals.intNullToEmpty(rsSig(0))
                 sig.ProviderSignatureText = swglobals.sNullToEmpty(rsSig(3))
                 strText = swglobals.sNullToEmpty(rsSig(4))
@@ -235,7 +236,7 @@ Partial Public Class frmReportConfiguration
 
                         MemStream = New MemoryStream(ByteArray)
 
-                        fsImage = Image.FromStream(MemStream)
+                        fsImage = New Bitmap(Image.FromStream(MemStream))
                         MemStream.Close()
 
                         sig.ProviderImage = fsImage
@@ -252,7 +253,7 @@ Partial Public Class frmReportConfiguration
             MessageBox.Show("Error obtaining signature")
             MessageBox.Show(ex.ToString)
         Finally
-            rsSig.Close()
+            If rsSig IsNot Nothing Then rsSig.Close()
 
         End Try
     End Sub

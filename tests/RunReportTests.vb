@@ -75,6 +75,42 @@ Public Class RunReportTests
     End Sub
 
     <Fact>
+    Public Sub CustomTemplateSignsWithTheTreatingProvidersOwnSignatureOnly()
+        ' Provider 1, listed before 9200, has a signature file; 9200, who treats, has none. The
+        ' patient signed in on the pad, so the sign-in image is in the header as well.
+        Dim dir = Path.Combine(Path.GetTempPath(), "custom9200")
+        Directory.CreateDirectory(dir)
+        Dim png = Path.Combine(dir, "sig1.png")
+        Using b As New System.Drawing.Bitmap(40, 20) : b.Save(png) : End Using
+        File.WriteAllText(Path.Combine(dir, "VisitReport.rtf"), "{\rtf1 [%ReportBody%] In:[%SignInSignature%] Provider:[%ProviderSignature%]:[%ProviderName%]}")
+        Exec("update providers set signature_file = @p0 where provider_id = 1", png)
+        Exec("update report_master set rpt_path = @p0 where rpt_id = 12", dir)
+        Exec("update system_settings set print_using_custom_template = 'Y', print_patient_signature = 'Both'")
+        Exec("delete from visit_biometrics where visit_id = 9200")
+        Exec("insert into visit_biometrics (visit_id, signature_text, create_dt) values (9200, '0A1B2C3D', '2024-05-06 09:30:00')")
+        swglobals.gSignaturePadAvailable = True
+        Dim frm = OpenFromMenu()
+        Try
+            PickReport(frm, 12)
+            PickCase(frm, 9200)
+            Click(Field(Of RadioButton)(frm, "rbOtherVisit"))
+            Field(Of ComboBox)(frm, "cmbDates").SelectedIndex = Field(Of ArrayList)(frm, "_VisitIdTable").IndexOf(9200)
+            Click(Field(Of Control)(frm, "pbGenerate1"))
+
+            Dim rtf = ReportText("9200_9200_SOAP_*_DATES_2024_05_06.rtf")
+            Assert.Matches("In:\{\\pict", rtf)
+            Assert.Contains(" Provider::Nora Runwell}", rtf)
+        Finally
+            swglobals.gSignaturePadAvailable = False
+            Exec("update system_settings set print_using_custom_template = 'N', print_patient_signature = 'N'")
+            Exec("update report_master set rpt_path = NULL where rpt_id = 12")
+            Exec("update providers set signature_file = NULL where provider_id = 1")
+            Exec("delete from visit_biometrics where visit_id = 9200")
+            Done(frm)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DateRangeJoinsTheCaseVisitsAndNotesInTheRangeInDateOrder()
         Dim frm = OpenFromMenu()
         Try
