@@ -79,11 +79,12 @@ Module main_module
 
         'Format the error code to display reason for error
         Try
-
+            S = Space(256)
             nSize = FormatMessage(FORMAT_MESSAGE_FROM_SYSTEM, 0&, L, 0&, S, Len(S), 0&)
         Catch ex As Exception
             Debug.WriteLine("Exception occured while formating the Error Message !!" & ex.Message)
         End Try
+        Return Left(S, CInt(nSize))
 
     End Function
     ''' <summary>
