@@ -10,7 +10,7 @@ Public Class SQLClient
     ''' output and then raised to the caller.
     ''' </summary>
     Public Sub getConnected()
-        Dim sServerInfo As String
+        Dim sServerInfo As String = System.Configuration.ConfigurationManager.ConnectionStrings("ReportEngine")?.ConnectionString
         Try
             If sServerInfo = "" Then
                 sServerInfo = "initial catalog=Report Engine; data Source=dbserver.example; User ID=sa;"
