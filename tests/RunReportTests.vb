@@ -46,14 +46,19 @@ Public Class RunReportTests
         Field(Of ComboBox)(frm, "cmbCase").SelectedIndex = Field(Of ArrayList)(frm, "_CaseId").IndexOf(caseId)
     End Sub
 
+    ''' <summary>Picks the Other time frame and that visit's date, as a user does.</summary>
+    Private Shared Sub PickOtherVisit(ByVal frm As Form, ByVal visitId As Integer)
+        Click(Field(Of RadioButton)(frm, "rbOtherVisit"))
+        Field(Of ComboBox)(frm, "cmbDates").SelectedIndex = Field(Of ArrayList)(frm, "_VisitIdTable").IndexOf(visitId)
+    End Sub
+
     <Fact>
     Public Sub VisitReportForAnotherVisitWritesHeaderBodyFooterAndLogsTheRun()
         Dim frm = OpenFromMenu()
         Try
             PickReport(frm, 12)
             PickCase(frm, 9200)
-            Click(Field(Of RadioButton)(frm, "rbOtherVisit"))
-            Field(Of ComboBox)(frm, "cmbDates").SelectedIndex = Field(Of ArrayList)(frm, "_VisitIdTable").IndexOf(9200)
+            PickOtherVisit(frm, 9200)
             Click(Field(Of Control)(frm, "pbGenerate1"))
 
             Assert.Empty(Shown)
@@ -93,8 +98,7 @@ Public Class RunReportTests
         Try
             PickReport(frm, 12)
             PickCase(frm, 9200)
-            Click(Field(Of RadioButton)(frm, "rbOtherVisit"))
-            Field(Of ComboBox)(frm, "cmbDates").SelectedIndex = Field(Of ArrayList)(frm, "_VisitIdTable").IndexOf(9200)
+            PickOtherVisit(frm, 9200)
             Click(Field(Of Control)(frm, "pbGenerate1"))
 
             Dim rtf = ReportText("9200_9200_SOAP_*_DATES_2024_05_06.rtf")
